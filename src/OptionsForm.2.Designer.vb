@@ -1,0 +1,55 @@
+Partial Class OptionsForm
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents ApplyButton As System.Windows.Forms.Button
+    Friend WithEvents OkButton As System.Windows.Forms.Button
+    Friend WithEvents CancelButton_ As System.Windows.Forms.Button
+    Friend WithEvents PcAutoLoggingSoundGroupBox As System.Windows.Forms.GroupBox
+    Friend WithEvents PcAutoRecordSoundIntervalDateTimePicker As System.Windows.Forms.DateTimePicker
+    Friend WithEvents PcAutoRecordSoundIntervalLabel As System.Windows.Forms.Label
+    Friend WithEvents RealTimeSoundGraphColorLabel As System.Windows.Forms.Label
+    Friend WithEvents RealTimeSoundGraphYScaleMaxNumericUpDown As System.Windows.Forms.NumericUpDown
+    Friend WithEvents RealTimeSoundGraphYScaleMinNumericUpDown As System.Windows.Forms.NumericUpDown
+    Friend WithEvents Label34 As System.Windows.Forms.Label
+    Friend WithEvents Label35 As System.Windows.Forms.Label
+    Friend WithEvents RealTimeSoundGraphColorPictureBox As System.Windows.Forms.PictureBox
+    Friend WithEvents OptionsTreeView As System.Windows.Forms.TreeView
+    Friend WithEvents PcSoundLevelPanel As System.Windows.Forms.Panel
+    Friend WithEvents RealTimeSoundGraphGroupBox As System.Windows.Forms.GroupBox
+    Friend WithEvents OptionsPanel As System.Windows.Forms.Panel
+    Friend WithEvents ManufacturePanel As System.Windows.Forms.Panel
+    Friend WithEvents DeviceSerialGroupBox As System.Windows.Forms.GroupBox
+    Friend WithEvents DoseSerialTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents MicroPhoneSerialTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents MeterMicroPhoneSerialLabel As System.Windows.Forms.Label
+    Friend WithEvents MeterSerialTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents MeterGeneralPanel As System.Windows.Forms.Panel
+    Friend WithEvents OffsetGroupBox As System.Windows.Forms.GroupBox
+    Friend WithEvents SplAlarmNumericUpDown As System.Windows.Forms.NumericUpDown
+    Friend WithEvents SplAlarmLabel As System.Windows.Forms.Label
+    Friend WithEvents DateTimeGroupBox As System.Windows.Forms.GroupBox
+    Friend WithEvents SynchronizeWithComputerTimeCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents Label15 As System.Windows.Forms.Label
+    Friend WithEvents Label14 As System.Windows.Forms.Label
+    Friend WithEvents Label13 As System.Windows.Forms.Label
+    Friend WithEvents OffsetNumericUpDown As System.Windows.Forms.NumericUpDown
+    Friend WithEvents OffsetRangeComboBox As System.Windows.Forms.ComboBox
+    Friend WithEvents OffsetFrequencyWeightComboBox As System.Windows.Forms.ComboBox
+    Friend WithEvents SoundLogsGraphGroupBox As System.Windows.Forms.GroupBox
+    Friend WithEvents RecordedSoundGraphYScaleGroupBox As System.Windows.Forms.GroupBox
+    Friend WithEvents RecordedSoundGraphYScaleAutoCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents RecordedSoundGraphYScaleManuGroupBox As System.Windows.Forms.GroupBox
+    Friend WithEvents RecordedSoundGraphYScaleMaxNumericUpDown As System.Windows.Forms.NumericUpDown
+    Friend WithEvents RecordedSoundGraphYScaleMinNumericUpDown As System.Windows.Forms.NumericUpDown
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents RecordedSoundGraphColorLabel As System.Windows.Forms.Label
+    Friend WithEvents RecordedSoundGraphColorPictureBox As System.Windows.Forms.PictureBox
+    Friend WithEvents RealTimeSoundGraphYScaleGroupBox As System.Windows.Forms.GroupBox
+    Friend WithEvents DoseSetupPanel As System.Windows.Forms.Panel
+    Friend WithEvents DoseSetupImportButton As System.Windows.Forms.Button
+    Friend WithEvents DoseSetupExportButton As System.Windows.Forms.Button
+    Friend WithEvents DoseRuleLabel As System.Windows.Forms.Label
+End Class
