@@ -374,7 +374,7 @@ Public Class MainForm
 
     If IsAutoRecordActive Then
       Dim indexText As String
-      If AutoStore.Index >= AutoRecord.Max Then
+      If AutoStore.Index >= Communication.AutoRecord.Max Then
         indexText = "MAX"
       Else
         indexText = CStr(AutoStore.Index)
@@ -673,7 +673,7 @@ Public Class MainForm
     If Meter.Protocol IsNot Nothing Then
       AddHandler Meter.Protocol.Online, AddressOf Protocol_Online
       AddHandler Meter.Protocol.Offline, AddressOf Protocol_Offline
-      AddHandler Meter.Protocol.ReportNowDataset, AddressOf Protocol_ReceiveReport
+      AddHandler Meter.Protocol.ReportNowSoundDataset, AddressOf Protocol_ReceiveReport
       AddHandler Meter.Protocol.ReportDisplayData, AddressOf Protocol_ReceiveReport
       AddHandler Meter.Protocol.ResponseDeviceInformation, AddressOf Protocol_ResponseDeviceInformation
       AddHandler Meter.Protocol.ResponseNowSoundDataset, AddressOf Protocol_ResponseNowSoundData
@@ -685,7 +685,7 @@ Public Class MainForm
     If Meter.Protocol IsNot Nothing Then
       RemoveHandler Meter.Protocol.Online, AddressOf Protocol_Online
       RemoveHandler Meter.Protocol.Offline, AddressOf Protocol_Offline
-      RemoveHandler Meter.Protocol.ReportNowDataset, AddressOf Protocol_ReceiveReport
+      RemoveHandler Meter.Protocol.ReportNowSoundDataset, AddressOf Protocol_ReceiveReport
       RemoveHandler Meter.Protocol.ReportDisplayData, AddressOf Protocol_ReceiveReport
       RemoveHandler Meter.Protocol.ResponseDeviceInformation, AddressOf Protocol_ResponseDeviceInformation
       RemoveHandler Meter.Protocol.ResponseNowSoundDataset, AddressOf Protocol_ResponseNowSoundData
@@ -879,7 +879,7 @@ Public Class MainForm
     NoiseDatasetsGetter.OpenNoiseDatasets(Me)
   End Sub
 
-  Private Sub ExitToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ExitToolStripMenuItem.Click
+  Private Sub ExitToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ExitToolStripMenuItem.Click, Exit2ToolStripMenuItem.Click
     Me.Close()
   End Sub
 
@@ -1093,7 +1093,7 @@ Public Class MainForm
 #End Region
 
   Private Sub UserInformation2ToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles UserInformation2ToolStripMenuItem.Click, UserInformationToolStripMenuItem.Click
-
+    NoiseDataListForm.GetUserInformation(Me)
   End Sub
 
 #Region "Options dialog "
@@ -1214,15 +1214,15 @@ Public Class MainForm
     ShowMeterDateTime(e.Dataset.DateTime)
   End Sub
 
-  Private Sub StartRecordingToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles StartRecordingToolStripButton.Click, StartRecordingToolStripMenuItem.Click
+  Private Sub StartRecordingToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles StartRecordingToolStripButton.Click, StartRecordingToolStripMenuItem.Click, StartRecording2ToolStripMenuItem.Click
     StartAutoRecord()
   End Sub
 
-  Private Sub StopRecordingToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles StopRecordingToolStripButton.Click, StopRecordingToolStripMenuItem.Click
+  Private Sub StopRecordingToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles StopRecordingToolStripButton.Click, StopRecordingToolStripMenuItem.Click, StopRecording2ToolStripMenuItem.Click
     StopAutoRecord()
   End Sub
 
-  Private Sub DownloadSoundDatasetsToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DownloadSoundDatasetsToolStripButton.Click, DownloadSoundDatasetsToolStripMenuItem.Click
+  Private Sub DownloadSoundDatasetsToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DownloadSoundDatasetsToolStripButton.Click, DownloadSoundDatasetsToolStripMenuItem.Click, DownloadSoundDatasets2ToolStripMenuItem.Click
     SoundDatasetsGetter.DownloadSoundDatasets(Me, Meter.Protocol)
   End Sub
 
@@ -1294,7 +1294,7 @@ Public Class MainForm
     ShowStatusBAR_Message("")
   End Sub
 
-  Private Sub ConnectToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ConnectToolStripButton.Click, ConnectToolStripMenuItem.Click
+  Private Sub ConnectToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ConnectToolStripButton.Click, ConnectToolStripMenuItem.Click, Connect2ToolStripMenuItem.Click
     ConnectDevice(My.Settings.PortName)
   End Sub
 

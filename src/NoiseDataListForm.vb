@@ -215,7 +215,7 @@ Public Class NoiseDataListForm
     End Sub
 
     Private WithEvents NoisePrintDOCs As New Printing.PrintDocument
-    Private Function GetUserInformation() As Boolean
+    Friend Shared Function GetUserInformation(ByVal owner As IWin32Window) As Boolean
         Using userForm As New NoiseReportUserForm
             With userForm
                 .UserCompanyNameTextBox.Text = My.Settings.UserCompanyName
@@ -228,7 +228,7 @@ Public Class NoiseDataListForm
                 .UserNoteTextBox.Text = My.Settings.UserNote
 
                 ' Settings change only on OK; Cancel leaves them unchanged and stops the print.
-                GetUserInformation = (.ShowDialog(Me) = Windows.Forms.DialogResult.OK)
+                GetUserInformation = (.ShowDialog(owner) = Windows.Forms.DialogResult.OK)
                 If GetUserInformation Then
                     My.Settings.UserCompanyName = .UserCompanyNameTextBox.Text
                     My.Settings.UserWearerName = .UserWearerNameTextBox.Text
@@ -280,7 +280,7 @@ Public Class NoiseDataListForm
 
     Private EverSetupPrint As Boolean
     Private Sub PrintToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrintToolStripButton.Click
-        If Not GetUserInformation() Then
+        If Not GetUserInformation(Me) Then
             Exit Sub
         End If
         NoiseDoseReport = GetSelectedNoiseDoseReport()
@@ -293,7 +293,7 @@ Public Class NoiseDataListForm
     End Sub
 
     Private Sub PrintPreviewToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrintPreviewToolStripButton.Click
-        If Not GetUserInformation() Then
+        If Not GetUserInformation(Me) Then
             Exit Sub
         End If
         NoiseDoseReport = GetSelectedNoiseDoseReport()
@@ -333,11 +333,11 @@ Public Class NoiseDataListForm
         MainForm.Cursor = Cursors.WaitCursor
         MainForm.CheckToolsBAR_ALL()
 
-        Dim file As IO.FileStream = Nothing
-        Dim binWrite As IO.BinaryWriter = Nothing
+        Dim file As System.IO.FileStream = Nothing
+        Dim binWrite As System.IO.BinaryWriter = Nothing
         Try
-            file = New IO.FileStream(fileName, IO.FileMode.Create)
-            binWrite = New IO.BinaryWriter(file)
+            file = New System.IO.FileStream(fileName, System.IO.FileMode.Create)
+            binWrite = New System.IO.BinaryWriter(file)
 
             ' The file layout is a header that carries the dataset count, then the meter
             ' configuration, then each dataset in its original list order, not the displayed sort
@@ -352,7 +352,7 @@ Public Class NoiseDataListForm
             ' The error is shown and not rethrown, so the cursor and toolbar reset below still
             ' run. FileMode.Create has already replaced any existing file, so a failure partway
             ' leaves that file incomplete.
-            MsgBox(Selverix.Devices.Text.SaveNoiseDatasetsFile, MsgBoxStyle.Critical, Selverix.Text.GetWriteFileErrorMessage(Selverix.Text.WriteFileError, ex))
+            MsgBox(Selverix.Text.GetWriteFileErrorMessage(fileName, ex), MsgBoxStyle.Critical, Selverix.Devices.Text.SaveNoiseDatasetsFile)
         Finally
             If file IsNot Nothing Then file.Dispose()
             If binWrite IsNot Nothing Then binWrite.Close()

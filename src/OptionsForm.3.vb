@@ -104,11 +104,6 @@ Partial Public Class OptionsForm
         End Set
     End Property
 
-    Private Enum MyStatus
-        Normal
-        DownloadMeterSetup
-        UpdateMeterSetup
-    End Enum
     Private privateStatus As MyStatus
 
     Private ReadOnly Property IsPcOptionsChanged() As Boolean
@@ -167,8 +162,8 @@ Partial Public Class OptionsForm
             MainForm.AutoStore.Interval = My.Settings.AutoStoreInterval.TotalSeconds
         End If
         If soundLogChanged Then
-            If SoundDataForm IsNot Nothing AndAlso Not SoundDataForm.IsDisposed Then
-                If SoundDataForm.IsViewingGraph Then SoundDataForm.ViewMeterValueGraph()
+            If SoundDatasetsGetter.SoundDataForm IsNot Nothing AndAlso Not SoundDatasetsGetter.SoundDataForm.IsDisposed Then
+                If SoundDatasetsGetter.SoundDataForm.IsViewingGraph Then SoundDatasetsGetter.SoundDataForm.ViewMeterValueGraph()
             End If
         End If
 
@@ -434,6 +429,19 @@ Partial Public Class OptionsForm
         End If
     End Sub
 
+    Private Sub Protocol_ResponseGetAlarm(ByVal sender As Object, ByVal e As ResponseEventArgs)
+        ' Like its Set twin: only the alarm step of a download takes the reply.
+        If Me.Status = MyStatus.DownloadMeterSetup AndAlso Me.MeterSetupStep = MeterSetup.FirstStep Then
+            RemoveHandler Me.Protocol.ResponseGetAlarmSetting, AddressOf Protocol_ResponseGetAlarm
+            ControlHelper.UIThread(Me, Sub()
+                                           Me.OldAlarm = DirectCast(e.ResponseData, Alarm)
+                                           Me.SplAlarmNumericUpDown.Value = CDec(Me.OldAlarm.SPL.Value)
+                                           Me.PeakAlarmNumericUpDown.Value = CDec(Me.OldAlarm.Peak.Value)
+                                           Me.DownloadMeterNext()
+                                       End Sub)
+        End If
+    End Sub
+
 #End Region
 
 #Region " Offset "
@@ -475,6 +483,20 @@ Partial Public Class OptionsForm
                                            ' IsOffsetChanged would stay false.
                                            Me.OldOffset = CType(Me.NowOffset.Clone(), Double(,))
                                            Me.UpdateMeterNext()
+                                       End Sub)
+        End If
+    End Sub
+
+    Private Sub Protocol_ResponseGetOffset(ByVal sender As Object, ByVal e As ResponseEventArgs)
+        If Me.Status = MyStatus.DownloadMeterSetup AndAlso Me.MeterSetupStep = MeterSetup.Offset Then
+            RemoveHandler Me.Protocol.ResponseGetOffsetSettings, AddressOf Protocol_ResponseGetOffset
+            ControlHelper.UIThread(Me, Sub()
+                                           ' NowOffset is a copy, so edits leave OldOffset as the meter holds it.
+                                           Me.OldOffset = DirectCast(e.ResponseData, Double(,))
+                                           Me.NowOffset = CType(Me.OldOffset.Clone(), Double(,))
+                                           Me.SetOffset(CType(Me.OffsetRangeComboBox.SelectedIndex, MeasureRange), _
+                                                        CType(Me.OffsetFrequencyWeightComboBox.SelectedIndex, FrequencyWeight))
+                                           Me.DownloadMeterNext()
                                        End Sub)
         End If
     End Sub
@@ -573,6 +595,17 @@ Partial Public Class OptionsForm
                                            Me.UpdateMeterNext()
                                        End Sub)
         End If
+    End Sub
+
+    ''' <summary>
+    ''' Shows the meter's clock, unless the PC time is shown or the user is editing the date or time.
+    ''' </summary>
+    Private Sub Protocol_ResponseGetDateTime(ByVal sender As Object, ByVal e As ResponseEventArgs)
+        ControlHelper.UIThread(Me, Sub()
+                                       If Not Me.SynchronizeWithComputerTimeCheckBox.Checked AndAlso Not Me.IsMeterDateTimeChanged Then
+                                           Me.SetMeterDateTime(CDate(e.ResponseData))
+                                       End If
+                                   End Sub)
     End Sub
 
     Private Sub DateTimeTimer_Tick(ByVal sender As System.Object, _

@@ -3,9 +3,9 @@ Imports Selverix.Devices.NoiseMeasurement
 Imports Selverix.Devices.SoundMeasurement
 Imports Selverix.Communication
 Imports Selverix.Communication.Responses
-Imports Ixbetra.UIThreadHelper
+Imports Mithras.UIThreadHelper
 Imports System.Runtime.CompilerServices
-Imports Ixbetra.Controls
+Imports Mithras.Controls
 Imports System.IO
 
 Partial Public Class OptionsForm
@@ -53,10 +53,10 @@ Partial Public Class OptionsForm
         End With
     End Sub
 
-    Private Function GetAutoRecord() As AutoRecord
+    Private Function GetAutoRecord() As Meter.AutoRecord
         ' The time of day is turned back into seconds, e.g. 01:02:03 gives 3723.
         With New TimeSpan(MeterAutoRecordIntervalDateTimePicker.Value.Hour, MeterAutoRecordIntervalDateTimePicker.Value.Minute, MeterAutoRecordIntervalDateTimePicker.Value.Second)
-            Return New AutoRecord(MeterAutoLoggingCheckBox.Checked, .TotalSeconds)
+            Return New Meter.AutoRecord(MeterAutoLoggingCheckBox.Checked, .TotalSeconds)
         End With
     End Function
 
@@ -100,11 +100,12 @@ Partial Public Class OptionsForm
         If Status = MyStatus.DownloadMeterSetup AndAlso MeterSetupStep = MeterSetup.MeterConfiguration Then
             RemoveHandler Protocol.ResponseGetMeterConfig, AddressOf Protocol_ResponseGetMeterConfiguration
             'It might be running in other thread rather than UI thread. So use UIThread
-            Ixbetra.UIThreadHelper.ControlHelper.UIThread(Me,
+            Mithras.UIThreadHelper.ControlHelper.UIThread(Me,
             Sub()
                 ' The cast assumes this response always carries a Meter.Configuration.
-                SetMeterConfiguration(DirectCast(e.ResponseData, Selverix.Devices.Meter.Configuration))
-                UpdateMeterNext()
+                OldMeterConfiguration = DirectCast(e.ResponseData, Selverix.Devices.Meter.Configuration)
+                SetMeterConfiguration(OldMeterConfiguration)
+                DownloadMeterNext()
             End Sub)
         End If
     End Sub
@@ -115,7 +116,7 @@ Partial Public Class OptionsForm
         If Status = MyStatus.UpdateMeterSetup AndAlso MeterSetupStep = MeterSetup.MeterConfiguration Then
             RemoveHandler Protocol.ResponseSetMeterConfig, AddressOf Protocol_ResponseSetMeterConfiguration
             'It might be running in other thread rather than UI thread. So use UIThread
-            Ixbetra.UIThreadHelper.ControlHelper.UIThread(Me,
+            Mithras.UIThreadHelper.ControlHelper.UIThread(Me,
             Sub()
                 ' The snapshot is rebuilt from the controls just written, so later change checks
                 ' compare against what the meter now holds.
@@ -186,9 +187,9 @@ Partial Public Class OptionsForm
             .FrequencyWeightSPL <= FrequencyWeight.C AndAlso
             .TimeWeight >= Selverix.Devices.SoundMeasurement.TimeWeight.Fast AndAlso
             .TimeWeight <= Selverix.Devices.SoundMeasurement.TimeWeight.Impulse AndAlso
-            DoseExchangeRateItem.FirstOrDefault(Function(c) CType(c.Tag, Integer) = .ExchangeRate) IsNot Nothing AndAlso
-            DoseFrequencyWeightPeakItem.FirstOrDefault(Function(f) f.Tag = .FrequencyWeightPEAK) IsNot Nothing AndAlso
-            DoseSpecificDurationItem.FirstOrDefault(Function(d) d.Tag = .RunningTime) IsNot Nothing Then
+            DoseExchangeRateItem.FirstOrDefault(Function(c) CType(c.Value, Integer) = .ExchangeRate) IsNot Nothing AndAlso
+            DoseFrequencyWeightPeakItem.FirstOrDefault(Function(f) f.Value = .FrequencyWeightPEAK) IsNot Nothing AndAlso
+            DoseSpecificDurationItem.FirstOrDefault(Function(d) d.Value = .RunningTime) IsNot Nothing Then
                 Return True
             End If
         End With
@@ -284,10 +285,17 @@ Partial Public Class OptionsForm
         If Status = MyStatus.DownloadMeterSetup AndAlso MeterSetupStep = MeterSetup.DoseSetup Then
             RemoveHandler Protocol.ResponseGetNoiseConfig, AddressOf Protocol_ResponseGetNoiseConfiguration
             'It might be running in other thread rather than UI thread. So use UIThread
-            Ixbetra.UIThreadHelper.ControlHelper.UIThread(Me,
+            Mithras.UIThreadHelper.ControlHelper.UIThread(Me,
             Sub()
-                SetNoiseDoseConfiguration(CType(e.ResponseData, Selverix.Devices.NoiseMeasurement.Configuration))
-                UpdateMeterNext()
+                ' The meter holds the seven presets; a reply that fails the check falls back to the defaults.
+                Dim configs() As Selverix.Devices.NoiseMeasurement.Configuration = TryCast(e.ResponseData, Selverix.Devices.NoiseMeasurement.Configuration())
+                If Not IsNoiseDoseConfigOK(configs) Then configs = DefaultNoiseDoseConfiguration
+                For i As Integer = 0 To 6
+                    NoiseDoseConfiguration(i) = CType(configs(i).Clone(), Selverix.Devices.NoiseMeasurement.Configuration)
+                    OldNoiseDoseConfiguration(i) = CType(configs(i).Clone(), Selverix.Devices.NoiseMeasurement.Configuration)
+                Next
+                If DoseRuleComboBox.SelectedIndex >= 0 Then SetNoiseDoseConfiguration(NoiseDoseConfiguration(DoseRuleComboBox.SelectedIndex))
+                DownloadMeterNext()
             End Sub)
         End If
     End Sub
@@ -297,7 +305,7 @@ Partial Public Class OptionsForm
         If Status = MyStatus.UpdateMeterSetup AndAlso MeterSetupStep = MeterSetup.DoseSetup Then
             RemoveHandler Protocol.ResponseSetNoiseConfig, AddressOf Protocol_ResponseSetNoiseConfiguration
             'It might be running in other thread rather than UI thread. So use UIThread
-            Ixbetra.UIThreadHelper.ControlHelper.UIThread(Me,
+            Mithras.UIThreadHelper.ControlHelper.UIThread(Me,
             Sub()
                 ' Each preset is cloned so that later edits to the working array don't reach the
                 ' snapshot. If they did, IsNoiseDoseConfigChanged would compare an object with
@@ -499,11 +507,11 @@ Partial Public Class OptionsForm
         If String.IsNullOrEmpty(FileName) Then Exit Sub
 
         Dim fs As FileStream = Nothing
-        Dim r As BinaryReader = Nothing
+        Dim r As System.IO.BinaryReader = Nothing
         Try
             ' FileShare.Read lets other readers open the file while it is being imported.
             fs = New FileStream(FileName, FileMode.Open, FileAccess.Read, FileShare.Read)
-            r = New BinaryReader(fs)
+            r = New System.IO.BinaryReader(fs)
         Catch ex As Exception
             If fs IsNot Nothing Then fs.Dispose()
             If r IsNot Nothing Then r.Close()

@@ -128,7 +128,7 @@ Partial Public Class OptionsForm
         Me.RealTimeSoundGraphYScaleMinNumericUpDown.Value = CDec(My.Settings.RealtimeSoundGraphYScaleMin)
         Me.RealTimeSoundGraphYScaleMaxNumericUpDown.Value = CDec(My.Settings.RealtimeSoundGraphYScaleMax)
 
-        Me.RecordedSoundGraphColorPictureBox.BackColor = My.Settings.RealtimeSoundGraphColor
+        Me.RecordedSoundGraphColorPictureBox.BackColor = My.Settings.RecordedSoundGraphColor
         Me.RecordedSoundGraphYScaleAutoCheckBox.Checked = My.Settings.RecordedSoundGraphYScaleAuto
         Me.RecordedSoundGraphYScaleMinNumericUpDown.Value = CDec(My.Settings.RecordedSoundGraphYScaleMin)
         Me.RecordedSoundGraphYScaleMaxNumericUpDown.Value = CDec(My.Settings.RecordedSoundGraphYScaleMax)

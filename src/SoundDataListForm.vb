@@ -332,10 +332,10 @@ Public Class SoundDataListForm
         ' An empty name means no file was chosen.
         Dim fileName As String = SoundLevelDataset.GetFileNameForSaveSoundDatasets(My.Settings.SoundDataSaveFolder)
         If String.IsNullOrEmpty(fileName) Then Return
-        Dim writer As IO.StreamWriter = Nothing
+        Dim writer As System.IO.StreamWriter = Nothing
         Try
             ' Overwrites the file, in the system ANSI code page.
-            writer = New IO.StreamWriter(fileName, False, System.Text.Encoding.Default)
+            writer = New System.IO.StreamWriter(fileName, False, System.Text.Encoding.Default)
             Try
                 Dim i As Integer
                 ' Writes every reading, not only the filtered ones.
@@ -343,12 +343,12 @@ Public Class SoundDataListForm
                     SoundDatasets.Item(i).Write(writer)
                 Next
                 ' Title and folder change only after every record was written.
-                Me.Text = IO.Path.GetFileName(fileName)
-                My.Settings.SoundDataSaveFolder = IO.Path.GetDirectoryName(fileName)
+                Me.Text = System.IO.Path.GetFileName(fileName)
+                My.Settings.SoundDataSaveFolder = System.IO.Path.GetDirectoryName(fileName)
                 ' GetDirectoryName gives null or empty when the name has no directory part, so the
                 ' root is used.
                 If String.IsNullOrEmpty(My.Settings.SoundDataSaveFolder) Then
-                    My.Settings.SoundDataSaveFolder = IO.Path.GetPathRoot(fileName)
+                    My.Settings.SoundDataSaveFolder = System.IO.Path.GetPathRoot(fileName)
                 End If
             Catch ex As Exception
                 ' Write errors. The outer handler reports failure to open the file.

@@ -75,13 +75,13 @@ Namespace NoiseMeasurement
 				Dim datasets As NoiseDoseList = CType(reader.Read(), NoiseDoseList)
 				reader.Dispose()
 				If datasets IsNot Nothing Then
-					My.Settings.NoiseDataSaveFolder = IO.Path.GetDirectoryName(strFileName)
+					My.Settings.NoiseDataSaveFolder = System.IO.Path.GetDirectoryName(strFileName)
 					' GetDirectoryName can give an empty result, so the path root is used as the
 					' folder instead.
 					If String.IsNullOrEmpty(My.Settings.NoiseDataSaveFolder) Then
-						My.Settings.NoiseDataSaveFolder = IO.Path.GetPathRoot(strFileName)
+						My.Settings.NoiseDataSaveFolder = System.IO.Path.GetPathRoot(strFileName)
 					End If
-					NoiseDatasetsGot(IO.Path.GetFileName(strFileName), datasets)
+					NoiseDatasetsGot(System.IO.Path.GetFileName(strFileName), datasets)
 					Return True
 				Else
 					Return False

@@ -23,7 +23,7 @@ Namespace SoundMeasurement
         ''' <summary>
         ''' One request object is created per downloader and returned on every access.
         ''' </summary>
-        Private _DeviceInformationRequest As New Requests.Request(RequestCommand.I)
+        Private _DeviceInformationRequest As New Requests.Request(RequestCommand.QueryDeviceInformation)
         Protected Overrides ReadOnly Property DeviceInformationRequest() As Selverix.Communication.Requests.Request
             Get
                 Return _DeviceInformationRequest

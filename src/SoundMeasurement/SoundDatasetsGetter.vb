@@ -92,12 +92,12 @@ Namespace SoundMeasurement
                 ' Nothing means the read produced no data; the saved folder is only updated after
                 ' a successful read.
                 If Not (soundDatasets Is Nothing) Then
-                    My.Settings.SoundDataSaveFolder = IO.Path.GetDirectoryName(fileName)
+                    My.Settings.SoundDataSaveFolder = System.IO.Path.GetDirectoryName(fileName)
                     ' Path.GetDirectoryName can return Nothing or empty, so the path root is
                     ' stored instead.
                     If (String.IsNullOrEmpty(My.Settings.SoundDataSaveFolder)) Then _
-                        My.Settings.SoundDataSaveFolder = IO.Path.GetPathRoot(fileName)
-                    SoundDatasetsGot(IO.Path.GetFileName(fileName), soundDatasets)
+                        My.Settings.SoundDataSaveFolder = System.IO.Path.GetPathRoot(fileName)
+                    SoundDatasetsGot(System.IO.Path.GetFileName(fileName), soundDatasets)
                     Return True
                 End If
             End With
