@@ -574,7 +574,7 @@ Partial Public Class OptionsForm
                 Selverix.Devices.NoiseMeasurement.Configuration.Write(NoiseDoseConfiguration(i), w)
             Next
         Catch ex As Exception
-            MsgBox(Selverix.Text.GetWriteFileErrorMessage(Selverix.Text.WriteFileError, ex), MsgBoxStyle.Critical, Selverix.Devices.Text.SaveNoiseDatasetsFile)
+            MsgBox(Selverix.Text.GetWriteFileErrorMessage(fileName, ex), MsgBoxStyle.Critical, Selverix.Devices.Text.SaveNoiseDatasetsFile)
         End Try
         If fs IsNot Nothing Then fs.Dispose()
         If w IsNot Nothing Then w.Close()

@@ -72,38 +72,38 @@ Partial Class SoundDataGraphForm
         '
         resources.ApplyResources(Me.ZoomToolStripButton, "ZoomToolStripButton")
         Me.ZoomToolStripButton.CheckOnClick = True
-        Me.ZoomToolStripButton.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        Me.ZoomToolStripButton.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
         Me.ZoomToolStripButton.Name = "ZoomToolStripButton"
         '
         'DragToolStripButton
         '
         resources.ApplyResources(Me.DragToolStripButton, "DragToolStripButton")
         Me.DragToolStripButton.CheckOnClick = True
-        Me.DragToolStripButton.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        Me.DragToolStripButton.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
         Me.DragToolStripButton.Name = "DragToolStripButton"
         '
         'PrintToolStripButton
         '
         resources.ApplyResources(Me.PrintToolStripButton, "PrintToolStripButton")
-        Me.PrintToolStripButton.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        Me.PrintToolStripButton.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
         Me.PrintToolStripButton.Name = "PrintToolStripButton"
         '
         'PrintPreviewToolStripButton
         '
         resources.ApplyResources(Me.PrintPreviewToolStripButton, "PrintPreviewToolStripButton")
-        Me.PrintPreviewToolStripButton.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        Me.PrintPreviewToolStripButton.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
         Me.PrintPreviewToolStripButton.Name = "PrintPreviewToolStripButton"
         '
         'PrintSetupToolStripButton
         '
         resources.ApplyResources(Me.PrintSetupToolStripButton, "PrintSetupToolStripButton")
-        Me.PrintSetupToolStripButton.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        Me.PrintSetupToolStripButton.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
         Me.PrintSetupToolStripButton.Name = "PrintSetupToolStripButton"
         '
         'OptionsToolStripButton
         '
         resources.ApplyResources(Me.OptionsToolStripButton, "OptionsToolStripButton")
-        Me.OptionsToolStripButton.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        Me.OptionsToolStripButton.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
         Me.OptionsToolStripButton.Name = "OptionsToolStripButton"
         '
         'SoundDataGraphForm

@@ -180,20 +180,20 @@ Partial Class SoundDataListForm
         'OpenToolStripButton
         '
         resources.ApplyResources(Me.OpenToolStripButton, "OpenToolStripButton")
-        Me.OpenToolStripButton.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        Me.OpenToolStripButton.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
         Me.OpenToolStripButton.Name = "OpenToolStripButton"
         '
         'SaveToolStripButton
         '
         resources.ApplyResources(Me.SaveToolStripButton, "SaveToolStripButton")
-        Me.SaveToolStripButton.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        Me.SaveToolStripButton.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
         Me.SaveToolStripButton.Name = "SaveToolStripButton"
         '
         'GraphToolStripButton
         '
         resources.ApplyResources(Me.GraphToolStripButton, "GraphToolStripButton")
         Me.GraphToolStripButton.CheckOnClick = True
-        Me.GraphToolStripButton.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        Me.GraphToolStripButton.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
         Me.GraphToolStripButton.Name = "GraphToolStripButton"
         '
         'SoundDataListForm

@@ -55,11 +55,9 @@ Namespace Global.Selverix
         End Function
 
         ''' <summary>
-        ''' Message for a file that cannot be written: the file name and the reason. A file name
-        ''' equal to WriteFileError (or empty) is left out of the message.
+        ''' Message for a file that cannot be written: the file name and the reason.
         ''' </summary>
         Public Shared Function GetWriteFileErrorMessage(ByVal fileName As String, ByVal ex As Exception) As String
-            If fileName = WriteFileError Then fileName = Nothing
             Return MakeMessage(WriteFileError, fileName, ex)
         End Function
 

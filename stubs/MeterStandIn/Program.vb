@@ -7,9 +7,8 @@
 ' While no request other than SetQuietMode (the PC's answer to a report) has arrived for 2 s, it sends
 ' a 0x70 and a 0x71 report once a second (not while a quiet mode other than None is set; after five
 ' reports with no frame from the PC it stops until the next one, so nothing piles up in the link while
-' no program listens). It exits
-' when the port closes, on SIGTERM, or when stdin reaches its end (stdin that ends within the first
-' second, as /dev/null does, is not watched).
+' no program listens). It exits when the port closes, on SIGTERM, or when stdin reaches its end
+' (stdin that ends within the first second, as /dev/null does, is not watched).
 
 Namespace MeterStandIn
 
@@ -29,10 +28,12 @@ Namespace MeterStandIn
     Private Unanswered As Integer
 
     Public Function Main(args As String()) As Integer
-      If args.Length = 4 AndAlso args(2) = "--ignore" Then
-        Dim code = args(3).ToLowerInvariant()
-        Ignored = If(code.StartsWith("0x"), Convert.ToInt32(code.Substring(2), 16), CInt(code))
-      ElseIf args.Length <> 2 Then
+      Dim code = If(args.Length = 4 AndAlso args(2) = "--ignore", args(3).ToLowerInvariant(), "")
+      If code.StartsWith("0x") AndAlso Integer.TryParse(code.Substring(2), NumberStyles.HexNumber, Inv, Ignored) Then
+      ElseIf Not Integer.TryParse(code, NumberStyles.None, Inv, Ignored) Then
+        Ignored = -1
+      End If
+      If args.Length <> 2 AndAlso (args.Length <> 4 OrElse Ignored < 0) Then
         Console.Error.WriteLine("usage: MeterStandIn.exe <device path> <data file> [--ignore 0xNN]")
         Return 2
       End If
