@@ -36,18 +36,26 @@ Public NotInheritable Class MeterLink
     ''' </summary>
     Friend Sub New(ignore As String)
         Port = "/dev/ttyUSB" & Interlocked.Increment(NextPort)
-        Dim meterEnd As String = "/tmp/meter-d-" & Path.GetFileName(Port)
-        Dim link As Process = Run("sh", Path.Combine(Root, "stubs", "SerialLink", "link.sh") & " " & Port & " " & meterEnd, False)
-        Dim line As String = link.StandardOutput.ReadToEnd()
-        link.WaitForExit()
-        If Not line.StartsWith("socat ") Then Throw New InvalidOperationException("link.sh: " & line & link.StandardError.ReadToEnd())
-        SocatPid = CInt(line.Substring(6).Trim())
-        Dim args As String = Path.Combine(Root, "stubs", "MeterStandIn", "bin", "Debug", "net48", "MeterStandIn.exe") & " " & meterEnd & " " & DataFile
-        If ignore IsNot Nothing Then args &= " --ignore " & ignore
-        StandIn = Run("mono", args, True)
-        If StandIn.StandardOutput.ReadLine() <> "ready" Then Throw New InvalidOperationException("meter stand-in did not start")
-        ' The stand-in's log lines are not needed; draining them keeps its output from blocking.
-        StandIn.BeginOutputReadLine()
+        Try
+            Dim meterEnd As String = "/tmp/meter-d-" & Path.GetFileName(Port)
+            Dim link As Process = Run("sh", Path.Combine(Root, "stubs", "SerialLink", "link.sh") & " " & Port & " " & meterEnd, False)
+            Dim line As String = link.StandardOutput.ReadToEnd()
+            link.WaitForExit()
+            If Not line.StartsWith("socat ") Then Throw New InvalidOperationException("link.sh: " & line & link.StandardError.ReadToEnd())
+            SocatPid = CInt(line.Substring(6).Trim())
+            Dim args As String = Path.Combine(Root, "stubs", "MeterStandIn", "bin", "Debug", "net48", "MeterStandIn.exe") & " " & meterEnd & " " & DataFile
+            If ignore IsNot Nothing Then args &= " --ignore " & ignore
+            StandIn = Run("mono", args, True)
+            If StandIn.StandardOutput.ReadLine() <> "ready" Then Throw New InvalidOperationException("meter stand-in did not start")
+            ' The stand-in's log lines are not needed; draining them keeps its output from blocking.
+            Dim output As StreamReader = StandIn.StandardOutput
+            Dim drain As New Thread(Sub() output.ReadToEnd()) With {.IsBackground = True}
+            drain.Start()
+            StandIn.BeginErrorReadLine()
+        Catch
+            Dispose()
+            Throw
+        End Try
     End Sub
 
     ''' <summary>
@@ -62,10 +70,8 @@ Public NotInheritable Class MeterLink
             End Try
             StandIn = Nothing
         End If
-        If SocatPid <> 0 Then
-            Run("kill", CStr(SocatPid), False).WaitForExit()
-            SocatPid = 0
-        End If
+        If SocatPid <> 0 Then Process.GetProcessById(SocatPid).Kill()
+        SocatPid = 0
     End Sub
 
     ''' <summary>
@@ -83,17 +89,18 @@ Public NotInheritable Class MeterLink
 
     Private Shared Function Run(fileName As String, arguments As String, keepInput As Boolean) As Process
         Dim info As New ProcessStartInfo(fileName, arguments) With {
-            .UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = Not keepInput,
+            .UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True,
             .RedirectStandardInput = keepInput}
         info.EnvironmentVariables.Remove("LD_PRELOAD")
         Return Process.Start(info)
     End Function
 
-    Private Shared Function FindRoot() As String
+    ''' <summary>Upwards from the test assembly; else from where this file was compiled.</summary>
+    Private Shared Function FindRoot(<System.Runtime.CompilerServices.CallerFilePath> Optional source As String = "") As String
         Dim folder As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
         Do Until folder Is Nothing OrElse File.Exists(Path.Combine(folder.FullName, "stubs", "SerialLink", "link.sh"))
             folder = folder.Parent
         Loop
-        Return If(folder Is Nothing, "/work/main", folder.FullName)
+        Return If(folder Is Nothing, Path.GetDirectoryName(Path.GetDirectoryName(source)), folder.FullName)
     End Function
 End Class

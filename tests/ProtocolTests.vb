@@ -141,13 +141,8 @@ Public Class ProtocolTests
         For Each line As String In File.ReadLines(MeterLink.DataFile)
             Dim f As String() = line.Split(New Char() {" "c, ControlChars.Tab}, StringSplitOptions.RemoveEmptyEntries)
             If f.Length < 3 OrElse f(0) <> "S" Then Continue For
-            Dim level As Double
-            Select Case f(2)
-                Case "OL" : level = Double.PositiveInfinity
-                Case "UL" : level = Double.NegativeInfinity
-                Case "--" : level = Double.NaN
-                Case Else : level = Double.Parse(f(2), CultureInfo.InvariantCulture)
-            End Select
+            Dim level As Double = If(f(2) = "OL", Double.PositiveInfinity, If(f(2) = "UL", Double.NegativeInfinity,
+                                     If(f(2) = "--", Double.NaN, Double.Parse(f(2), CultureInfo.InvariantCulture))))
             records.Add(New KeyValuePair(Of Date, Double)(Date.ParseExact(f(1), "yyyy-MM-dd'T'HH:mm:ss", CultureInfo.InvariantCulture), level))
         Next
         Return records

@@ -25,7 +25,7 @@
 '
 ' Records: Level = Double dB (+Inf over range, -Inf under range, NaN no value); Date = Int16 year,
 ' Byte month, day, hour, minute, second; SoundDataset = Level, Byte range, kind, time weight,
-' frequency weight, Date (23 bytes); DeviceInformation = Boolean SLMEnabled, NDMEnabled, Int32
+' frequency weight, Date (19 bytes); DeviceInformation = Boolean SLMEnabled, NDMEnabled, Int32
 ' SlmCount, SlmCapacity, NdmCount, NdmCapacity. The other records are read and written by the
 ' model classes (Meter.Configuration, Alarm, NoiseMeasurement.Configuration, NoiseDoseDataset).
 

@@ -29,10 +29,8 @@ Namespace MeterStandIn
 
     Public Function Main(args As String()) As Integer
       Dim code = If(args.Length = 4 AndAlso args(2) = "--ignore", args(3).ToLowerInvariant(), "")
-      If code.StartsWith("0x") AndAlso Integer.TryParse(code.Substring(2), NumberStyles.HexNumber, Inv, Ignored) Then
-      ElseIf Not Integer.TryParse(code, NumberStyles.None, Inv, Ignored) Then
-        Ignored = -1
-      End If
+      Dim hex = code.StartsWith("0x")
+      If Not Integer.TryParse(If(hex, code.Substring(2), code), If(hex, NumberStyles.HexNumber, NumberStyles.None), Inv, Ignored) Then Ignored = -1
       If args.Length <> 2 AndAlso (args.Length <> 4 OrElse Ignored < 0) Then
         Console.Error.WriteLine("usage: MeterStandIn.exe <device path> <data file> [--ignore 0xNN]")
         Return 2

@@ -36,6 +36,7 @@ Namespace Global.Selverix.Communication
         Private Const ETX As Byte = &H3
         Private Const MaxPayload As Integer = 8192
         Private Const ReadPollTimeout As Integer = 50
+        Private Const ReaderStopTimeout As Integer = 500
 
 #End Region
 
@@ -63,6 +64,7 @@ Namespace Global.Selverix.Communication
         Private ReadOnly WriteLock As New Object
         Private ReadOnly Pending As New Dictionary(Of Integer, PendingRequest)
         Private Port As SerialPort
+        Private Reader As Thread
         Private privatePortName As String = ""
         Private privateIsOnline As Boolean
         Private TimeoutCount As Integer
@@ -142,17 +144,18 @@ Namespace Global.Selverix.Communication
                 newPort.Dispose()
                 Return False
             End Try
+            Dim newReader As New Thread(Sub() ReadLoop(newPort))
+            newReader.IsBackground = True
+            newReader.Name = "Protocol reader " & portName
             SyncLock SyncRoot
                 Port = newPort
+                Reader = newReader
                 privatePortName = portName
                 privateIsOnline = False
                 TimeoutCount = 0
                 Pending.Clear()
             End SyncLock
-            Dim reader As New Thread(Sub() ReadLoop(newPort))
-            reader.IsBackground = True
-            reader.Name = "Protocol reader " & portName
-            reader.Start()
+            newReader.Start()
             Return True
         End Function
 
@@ -168,16 +171,22 @@ Namespace Global.Selverix.Communication
         ''' </summary>
         Private Sub ClosePort(ByVal only As SerialPort)
             Dim oldPort As SerialPort
+            Dim oldReader As Thread
             Dim wasOnline As Boolean
             SyncLock SyncRoot
                 oldPort = Port
                 If oldPort Is Nothing OrElse (only IsNot Nothing AndAlso only IsNot oldPort) Then Return
+                oldReader = Reader
                 Port = Nothing
+                Reader = Nothing
                 Pending.Clear()
                 wasOnline = privateIsOnline
                 privateIsOnline = False
             End SyncLock
-            ' The reader thread notices the closed port within its poll time and ends by itself.
+            ' The reader ends within its poll time; it must be gone before the port closes, or a
+            ' read still under way could take bytes from the next port that gets the same handle.
+            ' (The wait is bounded: the reader may be waiting for this thread in an event handler.)
+            If oldReader IsNot Nothing AndAlso oldReader IsNot Thread.CurrentThread Then oldReader.Join(ReaderStopTimeout)
             Try
                 oldPort.Close()
             Catch ex As Exception
@@ -255,6 +264,9 @@ Namespace Global.Selverix.Communication
                     ClosePort(readPort)
                     Exit Do
                 End Try
+                SyncLock SyncRoot
+                    If Port IsNot readPort Then Exit Do
+                End SyncLock
                 If count > 0 Then
                     For i As Integer = 0 To count - 1
                         received.Add(buffer(i))
