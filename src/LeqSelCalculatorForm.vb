@@ -39,10 +39,12 @@ Public Class LeqSelCalculatorForm
 
         GetSelectedPeriodOfTime(firstDateTime, lastDateTime)
 
-        ' The pickers are bounded only when the list holds more than two items.
-        If SoundDataForm.SoundDataListView.Items.Count > 2 Then
+        ' The pickers are bounded only when the list holds at least two items.
+        If SoundDataForm.SoundDataListView.Items.Count > 1 Then
 
             With Me.FirstDateDateTimePicker
+                ' Widened first, so a range later than the last one is not refused.
+                .MaxDate = DateTimePicker.MaximumDateTime
                 .MinDate = firstDateTime
                 .MaxDate = lastDateTime
                 .Value = firstDateTime
@@ -50,6 +52,7 @@ Public Class LeqSelCalculatorForm
             Me.FirstTimeDateTimePicker.Value = firstDateTime
 
             With Me.LastDateDateTimePicker
+                .MaxDate = DateTimePicker.MaximumDateTime
                 .MinDate = firstDateTime
                 .MaxDate = lastDateTime
                 .Value = lastDateTime

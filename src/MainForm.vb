@@ -742,14 +742,14 @@ Public Class MainForm
   End Sub
 
   ''' <summary>
-  ''' The dataset is cloned before it is read. The status bar then shows the PC clock from
-  ''' DateTime.Now, not a time from the meter, and only when IsUseful is true.
+  ''' The dataset is cloned before it is read. The status bar then shows the meter's clock from
+  ''' the dataset's time, and only when IsUseful is true.
   ''' </summary>
   Private Sub Protocol_ResponseNowSoundData(ByVal sender As Object, ByVal e As ResponseEventArgs)
     ControlHelper.UIThread(Me, Sub()
                                  Dim ds As SoundLevelDataset = CType(DirectCast(e.Response, NowSoundDatasetResponse).NowSoundDataset.Clone(), SoundLevelDataset)
                                  If ds.IsUseful Then
-                                   ShowMeterDateTime(DateTime.Now)
+                                   ShowMeterDateTime(ds.DateTime)
                                  End If
                                End Sub)
   End Sub

@@ -177,7 +177,6 @@ Partial Public Class NoiseDataGraphForm
         End If
 
         LastValidSoundDataset = DirectCast(NewRealtimeSoundDataset.Clone, SoundLevelDataset)
-        NewRealtimeSoundDataset.ToUseless()
 
         SoundLevelCounterAll += 1
         If (NewRealtimeSoundDataset.IsUnderload) Then
@@ -188,6 +187,7 @@ Partial Public Class NoiseDataGraphForm
             ' For example, 65.3 dB gives 653 - 100 + 1 = bin 554.
             SoundLevelCounter(CInt(NewRealtimeSoundDataset.Value.Value * 10) - MinValueX10 + MinValueIndex) += 1
         End If
+        NewRealtimeSoundDataset.ToUseless()
 
         Dim rnp(StatisticalNoiseLevelPercentage.Length - 1) As Double
 

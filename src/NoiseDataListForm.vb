@@ -102,6 +102,9 @@ Public Class NoiseDataListForm
         SortedNoiseDataListItems.Sort(ListItemSorters(ListItemSortColumn))
         NoiseDataListView.VirtualListSize = SortedNoiseDataListItems.Count
         NoiseDataListView.Update()
+        ' Emptying the view drops the selection without raising SelectedIndexChanged under Mono, so the
+        ' print buttons are set from the selection here.
+        NoiseDataListView_SelectedIndexChanged(NoiseDataListView, EventArgs.Empty)
 
     End Sub
 
@@ -289,6 +292,8 @@ Public Class NoiseDataListForm
         If Not EverSetupPrint Then
             If Not SetUpPrint() Then Exit Sub
         End If
+        ' Mono's print preview leaves its own controller on the document; the printer's goes back first.
+        NoisePrintDOCs.PrintController = New Printing.StandardPrintController()
         NoisePrintDOCs.Print()
     End Sub
 
@@ -299,6 +304,9 @@ Public Class NoiseDataListForm
         NoiseDoseReport = GetSelectedNoiseDoseReport()
         Using printPreviewDialog1 As New PrintPreviewDialog
             printPreviewDialog1.Document = NoisePrintDOCs
+            ' Mono's preview keeps a status-dialog controller it finds on the document (a print's or
+            ' an earlier preview's), so a plain one is put there first.
+            NoisePrintDOCs.PrintController = New Printing.StandardPrintController()
             printPreviewDialog1.ShowDialog()
         End Using
     End Sub

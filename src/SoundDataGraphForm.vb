@@ -238,6 +238,9 @@ Public Class SoundDataGraphForm
 
     Private Sub PrintPreviewToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrintPreviewToolStripButton.Click
         Using dlg As New PrintPreviewDialog
+            ' Mono keeps whatever controller the document holds (print setup wraps one), so the
+            ' preview and the print each set their own.
+            GraphPrintDOC.PrintController = New PreviewPrintController()
             dlg.Document = GraphPrintDOC
             dlg.ShowDialog()
         End Using
@@ -251,28 +254,30 @@ Public Class SoundDataGraphForm
     Private Sub PrintToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrintToolStripButton.Click
         ' The first print opens the print dialog. If it is cancelled, nothing prints.
         If EverSetUpPrint OrElse SetUpPrint() Then
+            GraphPrintDOC.PrintController = New StandardPrintController()
             GraphPrintDOC.Print()
         End If
     End Sub
 
 
     Private Sub GraphPrintDOC_BeginPrint(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintEventArgs) Handles GraphPrintDOC.BeginPrint
-        ' Origin at margins makes the drawing location relative to the margin bounds.
-        GraphPrintDOC.OriginAtMargins = True
+        ' The drawing location is worked out from the margin bounds in PrintPage (Mono ignores
+        ' OriginAtMargins).
+        GraphPrintDOC.OriginAtMargins = False
     End Sub
 
     Private Sub GraphPrintDOC_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles GraphPrintDOC.PrintPage
         Dim printscale As Double
         ' The larger ratio is used so both sides fit. Example: plot 800x600, margins 400x500 gives
-        ' scales 2 and 1.2, so 2 is used, printing 400x300 at (0,100).
+        ' scales 2 and 1.2, so 2 is used, printing 400x300 at (0,100) within the margins.
         Dim xScale As Double = Me.SoundDataPlot.Width / e.MarginBounds.Width
         Dim yScale As Double = Me.SoundDataPlot.Height / e.MarginBounds.Height
         'Use scale factor that fits all page within printable region
         printscale = Math.Max(xScale, yScale)
         Dim printSize As Size = New Size(Me.SoundDataPlot.Width / printscale, Me.SoundDataPlot.Height / printscale)
         'Center graph on paper
-        Dim location As Point = New Point((e.MarginBounds.Width - printSize.Width) / 2.0, _
-                                          (e.MarginBounds.Height - printSize.Height) / 2.0)
+        Dim location As Point = New Point(e.MarginBounds.Left + (e.MarginBounds.Width - printSize.Width) / 2.0, _
+                                          e.MarginBounds.Top + (e.MarginBounds.Height - printSize.Height) / 2.0)
 
         'Draw the graph to the Graphics object
         Me.SoundDataPlot.PlotSurface.Draw(e.Graphics, New Rectangle(location, printSize))

@@ -398,7 +398,7 @@ Public Class SoundDataListForm
         If IsInitialized Then
             SelectedSoundListItems = GetSelectedSoundDataListItem()
             ' CheckLeqSelEnable, called from here, overrides the Enabled values set above.
-            SelectSoundDataList(RecordKind, TimeWeight, FrequencyWeight)
+            SortSoundDataList()
         End If
         UpdatingCombobox = False
     End Sub

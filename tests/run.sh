@@ -6,5 +6,12 @@ dotnet build stubs/MeterStandIn/MeterStandIn.vbproj -v q -nologo
 dotnet build tests/SelverixDevices.Tests.vbproj -v q -nologo
 gcc -shared -fPIC -O2 -o stubs/SerialLink/ttyfix.so stubs/SerialLink/ttyfix.c -ldl
 export LD_PRELOAD="$PWD/stubs/SerialLink/ttyfix.so" MONO_IOMAP=all
+log=$(mktemp)
+status=0
 xvfb-run -a mono ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe \
-  tests/bin/Debug/net48/SelverixDevices.Tests.dll -noshadow "$@"
+  tests/bin/Debug/net48/SelverixDevices.Tests.dll -noshadow "$@" | tee "$log" || status=$?
+# The summary as one plain line: "N passed, N failed".
+sed -n 's/.*Total: \([0-9]*\), Errors: \([0-9]*\), Failed: \([0-9]*\), Skipped: \([0-9]*\).*/\1 \2 \3 \4/p' "$log" |
+  awk '{ print $1 - $2 - $3 - $4 " passed, " $2 + $3 " failed, " $4 " skipped" }'
+rm -f "$log"
+exit $status

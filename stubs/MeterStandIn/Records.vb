@@ -126,7 +126,7 @@ Namespace MeterStandIn
   ''' <summary>MeterConfiguration: auto record, auto play, device serials, SLM/NDM enabled.</summary>
   Friend Class MeterConfig
     Public AutoRecord As Boolean, Interval As Integer = 10
-    Public AutoPlay As Boolean, PlayTime As Byte() = {0, &HFF, 1, 1, 0, 8, 0, 0}   ' Rule, Year … Second
+    Public AutoPlay As Boolean, PlayTime As Byte() = {0, &HFF, &HFF, &HFF, &HFF, 8, 0, 0}   ' Rule, Year … Second
     Public Serials As String() = {"ST130-00417", "MIC-22815", "DOSE-0093"}
     Public Slm As Boolean = True, Ndm As Boolean = True
 

@@ -356,9 +356,17 @@ Namespace NPlot
             X1 = Nothing : X2 = Nothing : Y1 = Nothing
         End Sub
 
-        ''' <summary>Draws the plot (white background, drawables, axes) into bounds, e.g. onto a printed page.</summary>
+        ''' <summary>
+        ''' Draws the plot (white background, drawables, axes) into bounds, e.g. onto a printed page,
+        ''' through a bitmap of three times its size: Mono's printer graphics place text at another
+        ''' scale than lines.
+        ''' </summary>
         Public Sub Draw(ByVal g As Graphics, ByVal bounds As Rectangle)
-            Render(g, bounds)
+            Using bmp As New Bitmap(Math.Max(1, bounds.Width * 3), Math.Max(1, bounds.Height * 3)), bg As Graphics = Graphics.FromImage(bmp)
+                bg.ScaleTransform(3, 3)
+                Render(bg, New Rectangle(0, 0, bounds.Width, bounds.Height))
+                g.DrawImage(bmp, bounds)
+            End Using
         End Sub
 
         ''' <summary>World x and y limits outside which no ticks are drawn.</summary>
@@ -603,9 +611,11 @@ Namespace NPlot
                 End Get
             End Property
 
+            ''' <summary>The extent of the data; over (OL) and under (UL) range values and NaN do not widen it.</summary>
             Public Function DataBounds() As Double() Implements IPlot.DataBounds
                 If Xs.Length = 0 Then Return Nothing
-                Return {Xs.Min(), Xs.Max(), Ys.Min(), Ys.Max()}
+                Dim finite() As Double = Ys.Where(Function(y) Not Double.IsNaN(y) AndAlso Not Double.IsInfinity(y)).DefaultIfEmpty(0).ToArray()
+                Return {Xs.Min(), Xs.Max(), finite.Min(), finite.Max()}
             End Function
 
             Public Sub Draw(ByVal g As Graphics, ByVal t As PlotTransform) Implements IDrawable.Draw
