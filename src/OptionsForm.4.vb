@@ -294,7 +294,10 @@ Partial Public Class OptionsForm
                     NoiseDoseConfiguration(i) = CType(configs(i).Clone(), Selverix.Devices.NoiseMeasurement.Configuration)
                     OldNoiseDoseConfiguration(i) = CType(configs(i).Clone(), Selverix.Devices.NoiseMeasurement.Configuration)
                 Next
-                If DoseRuleComboBox.SelectedIndex >= 0 Then SetNoiseDoseConfiguration(NoiseDoseConfiguration(DoseRuleComboBox.SelectedIndex))
+                ' Like an import, the first rule is shown when none is chosen yet; with none, an edit
+                ' would go to preset -1.
+                If DoseRuleComboBox.SelectedIndex < 0 Then DoseRuleComboBox.SelectedIndex = 0
+                SetNoiseDoseConfiguration(NoiseDoseConfiguration(DoseRuleComboBox.SelectedIndex))
                 DownloadMeterNext()
             End Sub)
         End If

@@ -193,8 +193,9 @@ Public Class SoundDataGraphForm
                     RealtimeSoundDatasets.Add(NewRealtimeSoundDataset)
                     LastValidSoundDataset = NewRealtimeSoundDataset
                 End If
-                ' Marks the pending reading as used, so a tick with no new reading adds no point.
-                .ToUseless()
+                ' The pending reading, now in the list, is replaced by a useless one, so a tick with
+                ' no new reading adds no point.
+                NewRealtimeSoundDataset = New SoundLevelDataset
             End If
 
         End With

@@ -29,6 +29,8 @@ Public Class OptionsTests
                         Assert.Equal(10, Find(form, "MeterAutoRecordIntervalDateTimePicker").Value.Second)
                         Assert.True(Find(form, "AutoPlayEveryDayRadioButton").Checked)
                         Assert.Equal("ST130-00417", Find(form, "MeterSerialTextBox").Text)
+                        Assert.Equal(Rule.OSHA, Find(form, "DoseRuleComboBox").SelectedIndex)
+                        Assert.Equal(MeasureRange.Middle, Find(form, "DoseMeasureRangeComboBox").SelectedIndex)
                         Find(form, "DoseRuleComboBox").SelectedIndex = Rule.User
                         Assert.Equal(4, Find(form, "DoseExchangeRateComboBox").SelectedValue)
                         Assert.Equal(75D, Find(form, "DoseThresholdNumericUpDown").Value)
