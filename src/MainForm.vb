@@ -786,7 +786,7 @@ Public Class MainForm
 
   ''' <summary>
   ''' Graphics are set up first because they may resize the form, and centring needs the final size.
-  ''' Handlers are attached before the first connect.
+  ''' Handlers are attached before the first connect, which waits for Shown.
   ''' </summary>
   Private Sub MainForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
@@ -813,6 +813,13 @@ Public Class MainForm
 
     CheckToolsBAR_ALL()
     AddHandlerToProtocol()
+  End Sub
+
+  ''' <summary>
+  ''' Under Mono the window's thread is known only once it is shown, so the protocol's first
+  ''' events find their way to it only from then on.
+  ''' </summary>
+  Private Sub MainForm_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
     ConnectDevice(My.Settings.PortName)
   End Sub
 

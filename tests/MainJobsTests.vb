@@ -187,9 +187,6 @@ Public Class MainJobsTests
         settings("PortName") = port
         Using form As New MainForm()
             Try
-                ' Under Mono, Show raises Load inside the window's creation, before InvokeRequired
-                ' works; a reply in that moment would start the polling timer on the reader thread.
-                form.Handle.ToString()
                 form.Show()
                 Assert.True(MeterLink.WaitUntil(Function() form.Meter.IsOnline))
                 job(form)

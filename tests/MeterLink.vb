@@ -70,7 +70,12 @@ Public NotInheritable Class MeterLink
             End Try
             StandIn = Nothing
         End If
-        If SocatPid <> 0 Then Process.GetProcessById(SocatPid).Kill()
+        If SocatPid <> 0 Then
+            ' TERM, so that socat removes its links.
+            Dim socat As Process = Process.GetProcessById(SocatPid)
+            Process.Start("kill", SocatPid.ToString()).WaitForExit()
+            socat.WaitForExit(2000)
+        End If
         SocatPid = 0
     End Sub
 
