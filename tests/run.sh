@@ -5,6 +5,10 @@ cd "$(dirname "$0")/.."
 dotnet build stubs/MeterStandIn/MeterStandIn.vbproj -v q -nologo
 dotnet build tests/SelverixDevices.Tests.vbproj -v q -nologo
 gcc -shared -fPIC -O2 -o stubs/SerialLink/ttyfix.so stubs/SerialLink/ttyfix.c -ldl
+# A test prints: Debian's cups with cups-pdf stands in for a printer.
+pgrep -x cupsd >/dev/null || cupsd
+for i in $(seq 50); do lpstat -r >/dev/null 2>&1 && break; sleep 0.1; done
+lpstat -d 2>/dev/null | grep -q PDF || { lpadmin -p PDF -v cups-pdf:/ -E -m lsb/usr/cups-pdf/CUPS-PDF_opt.ppd 2>/dev/null && lpadmin -d PDF; }
 export LD_PRELOAD="$PWD/stubs/SerialLink/ttyfix.so" MONO_IOMAP=all
 log=$(mktemp)
 status=0
