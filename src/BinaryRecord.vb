@@ -32,10 +32,10 @@ Public Module BinaryRecord
     End Function
 
     ''' <summary>
-    ''' Writes a level as a Double; Nothing is written as NaN (no value).
+    ''' Writes a level as a Double.
     ''' </summary>
     Public Sub WriteLevel(ByVal w As System.IO.BinaryWriter, ByVal level As SoundLevel)
-        w.Write(If(level Is Nothing, Double.NaN, level.Value))
+        w.Write(level.Value)
     End Sub
 
 End Module

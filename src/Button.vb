@@ -37,14 +37,12 @@ Public Class Button
         ReDim UpImages(symbols.Length - 1)
         ReDim DownImages(symbols.Length - 1)
         For n As Integer = 0 To symbols.Length - 1
-            If symbols(n) IsNot Nothing Then
-                UpImages(n) = MakeTransparentCopy(symbols(n).OffImage, transparentColor)
-                DownImages(n) = MakeTransparentCopy(symbols(n).OnImage, transparentColor)
-            End If
+            UpImages(n) = MakeTransparentCopy(symbols(n).OffImage, transparentColor)
+            DownImages(n) = MakeTransparentCopy(symbols(n).OnImage, transparentColor)
         Next
         Draw(Sub(g As Graphics)
                  For n As Integer = 0 To symbols.Length - 1
-                     If symbols(n) IsNot Nothing Then DrawBitmap(g, UpImages(n), symbols(n).Location)
+                     DrawBitmap(g, UpImages(n), symbols(n).Location)
                  Next
              End Sub)
         AddHandlerToPictureBox()
@@ -97,7 +95,7 @@ Public Class Button
     ''' </summary>
     Private Function HitTest(ByVal point As Point) As Integer
         For n As Integer = 0 To Symbols.Length - 1
-            If Symbols(n) IsNot Nothing AndAlso Symbols(n).Bounds.Contains(point) Then Return n
+            If Symbols(n).Bounds.Contains(point) Then Return n
         Next
         Return -1
     End Function
@@ -108,8 +106,8 @@ Public Class Button
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
         RemoveHandlerFromPictureBox()
         For n As Integer = 0 To Symbols.Length - 1
-            If UpImages(n) IsNot Nothing Then UpImages(n).Dispose()
-            If DownImages(n) IsNot Nothing Then DownImages(n).Dispose()
+            UpImages(n).Dispose()
+            DownImages(n).Dispose()
         Next
         MyBase.Dispose(disposing)
     End Sub

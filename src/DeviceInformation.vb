@@ -4,15 +4,13 @@
 Public Class DeviceInformation
 
     Private ReadOnly _SLMEnabled As Boolean
-    Private ReadOnly _NDMEnabled As Boolean
     Private ReadOnly _SlmCount As Integer
     Private ReadOnly _SlmCapacity As Integer
     Private ReadOnly _NdmCount As Integer
     Private ReadOnly _NdmCapacity As Integer
 
-    Public Sub New(ByVal slmEnabled As Boolean, ByVal ndmEnabled As Boolean, ByVal slmCount As Integer, ByVal slmCapacity As Integer, ByVal ndmCount As Integer, ByVal ndmCapacity As Integer)
+    Public Sub New(ByVal slmEnabled As Boolean, ByVal slmCount As Integer, ByVal slmCapacity As Integer, ByVal ndmCount As Integer, ByVal ndmCapacity As Integer)
         _SLMEnabled = slmEnabled
-        _NDMEnabled = ndmEnabled
         _SlmCount = slmCount
         _SlmCapacity = slmCapacity
         _NdmCount = ndmCount
@@ -23,13 +21,6 @@ Public Class DeviceInformation
     Public ReadOnly Property SLMEnabled As Boolean
         Get
             Return _SLMEnabled
-        End Get
-    End Property
-
-    ''' <summary>True when the meter has the noise dose memory.</summary>
-    Public ReadOnly Property NDMEnabled As Boolean
-        Get
-            Return _NDMEnabled
         End Get
     End Property
 
@@ -62,11 +53,13 @@ Public Class DeviceInformation
     End Property
 
     ''' <summary>
-    ''' Reads the record: Boolean SLMEnabled, Boolean NDMEnabled, Int32 SlmCount, SlmCapacity,
-    ''' NdmCount, NdmCapacity.
+    ''' Reads the record: Boolean SLMEnabled, Boolean NDMEnabled (not kept), Int32 SlmCount,
+    ''' SlmCapacity, NdmCount, NdmCapacity.
     ''' </summary>
     Public Shared Function Read(ByVal r As System.IO.BinaryReader) As DeviceInformation
-        Return New DeviceInformation(r.ReadBoolean(), r.ReadBoolean(), r.ReadInt32(), r.ReadInt32(), r.ReadInt32(), r.ReadInt32())
+        Dim slmEnabled As Boolean = r.ReadBoolean()
+        r.ReadBoolean()
+        Return New DeviceInformation(slmEnabled, r.ReadInt32(), r.ReadInt32(), r.ReadInt32(), r.ReadInt32())
     End Function
 
 End Class

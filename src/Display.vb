@@ -61,9 +61,7 @@ Public Class Display
     ''' Draws the display data of a report or of a meter status reply on the UI thread.
     ''' </summary>
     Private Sub Protocol_DisplayData(ByVal sender As Object, ByVal e As Selverix.Communication.Responses.ResponseEventArgs)
-        Dim data As Byte() = TryCast(e.ResponseData, Byte())
-        If data Is Nothing Then Return
-        data = CType(data.Clone(), Byte())
+        Dim data As Byte() = CType(e.ResponseData, Byte())
         BeginOnUIThread(Sub() ShowDisplayData(data))
     End Sub
 

@@ -45,7 +45,6 @@ Public Class Meter
     ''' </summary>
     Public Sub Dispose() Implements IDisposable.Dispose
         If _Protocol IsNot Nothing Then
-            _Protocol.ClosePort()
             _Protocol.Dispose()
             _Protocol = Nothing
         End If
@@ -230,9 +229,9 @@ Public Class Meter
         Private ReadOnly _DoseSerial As String
 
         Public Sub New(ByVal meterSerial As String, ByVal microphoneSerial As String, ByVal doseSerial As String)
-            _MeterSerial = If(meterSerial, "")
-            _MicrophoneSerial = If(microphoneSerial, "")
-            _DoseSerial = If(doseSerial, "")
+            _MeterSerial = meterSerial
+            _MicrophoneSerial = microphoneSerial
+            _DoseSerial = doseSerial
         End Sub
 
         Public ReadOnly Property MeterSerial As String

@@ -9,9 +9,6 @@ Imports System.Runtime.Serialization
 Public Class OptionsTreeNode
     Inherits TreeNode
 
-    Public Sub New()
-    End Sub
-
     Protected Sub New(ByVal info As SerializationInfo, ByVal context As StreamingContext)
         MyBase.New(info, context)
         Me.Name = info.GetString("Name")

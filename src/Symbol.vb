@@ -25,9 +25,7 @@ Public Class Symbol
     ''' <summary>The rectangle the images cover on the picture.</summary>
     Public ReadOnly Property Bounds As Rectangle
         Get
-            Dim offSize As Size = If(OffImage Is Nothing, Size.Empty, OffImage.Size)
-            Dim onSize As Size = If(OnImage Is Nothing, Size.Empty, OnImage.Size)
-            Return New Rectangle(Location, New Size(Math.Max(offSize.Width, onSize.Width), Math.Max(offSize.Height, onSize.Height)))
+            Return New Rectangle(Location, New Size(Math.Max(OffImage.Width, OnImage.Width), Math.Max(OffImage.Height, OnImage.Height)))
         End Get
     End Property
 

@@ -96,6 +96,8 @@ Public Class OptionsTests
             settings("SynchronizeMeterWithPcTime") = False
             Using form As New OptionsForm()
                 form.Initialize(meter)
+                ' Under Mono a text box can fail to lay out when its window is made during Show.
+                form.Handle.ToString()
                 form.Show()
                 Try
                     Assert.True(MeterLink.WaitUntil(Function() Status(form) = "Normal", 8000))

@@ -13,7 +13,7 @@ export LD_PRELOAD="$PWD/stubs/SerialLink/ttyfix.so" MONO_IOMAP=all
 log=$(mktemp)
 status=0
 xvfb-run -a mono ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe \
-  tests/bin/Debug/net48/SelverixDevices.Tests.dll -noshadow "$@" | tee "$log" || status=$?
+  tests/bin/Debug/net48/SelverixDevices.Tests.dll -noshadow -parallel none "$@" | tee "$log" || status=$?
 # The summary as one plain line: "N passed, N failed".
 sed -n 's/.*Total: \([0-9]*\), Errors: \([0-9]*\), Failed: \([0-9]*\), Skipped: \([0-9]*\).*/\1 \2 \3 \4/p' "$log" |
   awk '{ print $1 - $2 - $3 - $4 " passed, " $2 + $3 " failed, " $4 " skipped" }'

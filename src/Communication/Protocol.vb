@@ -83,13 +83,6 @@ Namespace Communication
 #End Region
 
         ''' <summary>
-        ''' Creates the protocol with no port open (Connecter opens one).
-        ''' </summary>
-        Public Sub New()
-            MyBase.New()
-        End Sub
-
-        ''' <summary>
         ''' Decodes a reply or report and raises its event.
         ''' </summary>
         Protected Overrides Sub ProcessResponse(ByVal command As Integer, ByVal payload As Byte())
@@ -102,9 +95,9 @@ Namespace Communication
                     Case ReportNowSoundDatasetCode
                         RaiseEvent ReportNowSoundDataset(Me, New ResponseEventArgs(New Responses.NowSoundDatasetResponse(command, payload, SoundMeasurement.SoundLevelDataset.Read(r))))
                     Case RequestCommand.QueryMeterStatus
-                        RaiseEvent ResponseMeterStatus(Me, New ResponseEventArgs(New Responses.DisplayDataResponse(command, payload, r.ReadBytes(DisplayDataLength))))
+                        RaiseEvent ResponseMeterStatus(Me, Plain(command, payload, r.ReadBytes(DisplayDataLength)))
                     Case ReportDisplayDataCode
-                        RaiseEvent ReportDisplayData(Me, New ResponseEventArgs(New Responses.DisplayDataResponse(command, payload, r.ReadBytes(DisplayDataLength))))
+                        RaiseEvent ReportDisplayData(Me, Plain(command, payload, r.ReadBytes(DisplayDataLength)))
                     Case RequestCommand.EraseMeter
                         RaiseEvent ResponseEraseMeterData(Me, Plain(command, payload, Nothing))
                     Case RequestCommand.ReadSoundDatasets

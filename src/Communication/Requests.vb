@@ -128,7 +128,7 @@ Namespace Communication.Requests
         ''' The reply starts with the Int32 index asked for.
         ''' </summary>
         Public Function IsAnsweredBy(ByVal response As Selverix.Communication.Responses.Response) As Boolean Implements Selverix.Communication.Requests.IDatasetsRequest.IsAnsweredBy
-            Return response IsNot Nothing AndAlso response.Command = Command AndAlso response.Payload.Length >= 4 _
+            Return response.Command = Command AndAlso response.Payload.Length >= 4 _
                 AndAlso BitConverter.ToInt32(response.Payload, 0) = privateIndex
         End Function
     End Class
@@ -163,7 +163,7 @@ Namespace Communication.Requests
         ''' The reply starts with the Int16 index asked for.
         ''' </summary>
         Public Function IsAnsweredBy(ByVal response As Selverix.Communication.Responses.Response) As Boolean Implements Selverix.Communication.Requests.IDatasetsRequest.IsAnsweredBy
-            Return response IsNot Nothing AndAlso response.Command = Command AndAlso response.Payload.Length >= 2 _
+            Return response.Command = Command AndAlso response.Payload.Length >= 2 _
                 AndAlso BitConverter.ToInt16(response.Payload, 0) = privateIndex
         End Function
     End Class

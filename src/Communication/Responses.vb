@@ -68,24 +68,4 @@ Namespace Communication.Responses
         End Property
     End Class
 
-    ''' <summary>
-    ''' The LCD state: the reply to QueryMeterStatus or the unsolicited report 0x71.
-    ''' </summary>
-    Public Class DisplayDataResponse
-        Inherits Selverix.Communication.Responses.Response
-
-        Public Sub New(ByVal command As Integer, ByVal payload As Byte(), ByVal displayData As Byte())
-            MyBase.New(command, payload, displayData)
-        End Sub
-
-        ''' <summary>
-        ''' 32 bytes; bit n (byte n \ 8, bit n Mod 8, LSB first) = LCD symbol n on.
-        ''' </summary>
-        Public ReadOnly Property DisplayData() As Byte()
-            Get
-                Return CType(ParsedData, Byte())
-            End Get
-        End Property
-    End Class
-
 End Namespace

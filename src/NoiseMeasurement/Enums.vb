@@ -30,9 +30,6 @@ Namespace NoiseMeasurement
     Public Enum StopReason As Integer
         Key = 0
         RunningTimeReached = 1
-        BatteryLow = 2
-        MemoryFull = 3
-        PC = 4
     End Enum
 
     ''' <summary>

@@ -41,16 +41,14 @@ Namespace NoiseMeasurement
                        ByVal exposureHours As Double, ByVal ln As SoundLevel(),
                        ByVal leq As SoundLevel, ByVal sel As SoundLevel, ByVal lep As SoundLevel, ByVal twa As SoundLevel, ByVal lavg As SoundLevel,
                        ByVal user As UserInformation, ByVal serial As Meter.DeviceSerial)
-            If doses Is Nothing OrElse doses.Length <> 9 Then Throw New ArgumentException("9 doses expected.", NameOf(doses))
-            If ln Is Nothing OrElse ln.Length <> 5 Then Throw New ArgumentException("5 statistical levels expected.", NameOf(ln))
             Me.Config = config
             _PlayInfo = play
-            Me.Doses = CType(doses.Clone(), Integer())
+            Me.Doses = doses
             Me.SPLMax = splMax
             Me.SPLMin = splMin
             Me.PeakMax = peakMax
             Me.ExposureHours = exposureHours
-            Me.Ln = CType(ln.Clone(), SoundLevel())
+            Me.Ln = ln
             Me.LEQ = leq
             Me.SEL = sel
             Me.LEP = lep
@@ -240,7 +238,6 @@ Namespace NoiseMeasurement
         End Function
 
         Private Shared Function LevelText(ByVal level As SoundLevel) As String
-            If level Is Nothing Then Return SoundLevel.NoValueMark
             If Double.IsNaN(level.Value) OrElse Double.IsInfinity(level.Value) Then Return level.ToString()
             Return level.ToString() & " dB"
         End Function

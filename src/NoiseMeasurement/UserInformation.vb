@@ -19,8 +19,7 @@ Namespace NoiseMeasurement
 
         Public Sub New(ByVal company As String, ByVal wearer As String, ByVal location As String, ByVal department As String,
                        ByVal jobFunction As String, ByVal payrollNumber As String, ByVal idNumber As String, ByVal note As String)
-            Fields = New String() {company, wearer, location, department, jobFunction, payrollNumber, idNumber, note}.
-                Select(Function(s) If(s, "")).ToArray()
+            Fields = New String() {company, wearer, location, department, jobFunction, payrollNumber, idNumber, note}
         End Sub
 
         Public ReadOnly Property Company As String

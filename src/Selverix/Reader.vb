@@ -12,7 +12,6 @@ Namespace Global.Selverix
         Private ReadOnly Owner As Form
         Private ReadOnly DialogBoxTitle As String
         Private ReadOnly Message As String
-        Private ReadOnly Max As Integer
         Private ProgressForm As Devices.ProgressBarForm
         Private IsCompleted As Boolean
         Private IsCancelled As Boolean
@@ -25,8 +24,7 @@ Namespace Global.Selverix
 
         ''' <summary>
         ''' A reader of fileName into datasets. The progress dialog gets dialogBoxTitle and
-        ''' message; max is the number of records expected (0 = unknown: the progress follows the
-        ''' position in the file).
+        ''' message and follows the position in the file (max is not used).
         ''' </summary>
         Protected Sub New(ByVal owner As Form, ByVal fileName As String, ByVal datasets As IList, ByVal dialogBoxTitle As String, ByVal message As String, ByVal max As Integer)
             Me.Owner = owner
@@ -34,7 +32,6 @@ Namespace Global.Selverix
             _Datasets = datasets
             Me.DialogBoxTitle = dialogBoxTitle
             Me.Message = message
-            Me.Max = max
         End Sub
 
 #End Region
@@ -137,8 +134,7 @@ Namespace Global.Selverix
             End Try
 
             If title IsNot Nothing Then
-                Dim fileStream As System.IO.FileStream = TryCast(reader.BaseStream, System.IO.FileStream)
-                MsgBox(Text.GetFileDataErrorMessage(If(fileStream Is Nothing, Nothing, fileStream.Name), failure), MsgBoxStyle.Critical, title)
+                MsgBox(Text.GetFileDataErrorMessage(CType(reader.BaseStream, System.IO.FileStream).Name, failure), MsgBoxStyle.Critical, title)
             End If
             Return False
         End Function
@@ -178,17 +174,12 @@ Namespace Global.Selverix
         End Sub
 
         ''' <summary>
-        ''' The number of records read of Max, or else the position in the file.
+        ''' Shows the position in the file.
         ''' </summary>
-        Private Sub ShowProgress(ByVal count As Integer)
-            Dim now As Long, total As Long
-            If Max > 0 Then
-                now = Math.Min(count, Max) : total = Max
-            Else
-                now = Stream.Position : total = Stream.Length
-            End If
+        Private Sub ShowProgress()
+            Dim total As Long = Stream.Length
             If total <= 0 Then Return
-            now = Math.Min(now, total)
+            Dim now As Long = Math.Min(Stream.Position, total)
             If CInt(now * 100L \ total) <> LastPercentage Then
                 LastPercentage = CInt(now * 100L \ total)
                 ProgressForm.ShowProgressBar(now, total)
@@ -217,7 +208,6 @@ Namespace Global.Selverix
         ''' </summary>
         Private Sub ProgressForm_Shown(ByVal sender As Object, ByVal e As EventArgs)
             Try
-                Dim count As Integer = 0
                 Do
                     Application.DoEvents()
                     If IsCancelled OrElse ProgressForm.DialogResult = DialogResult.Cancel Then
@@ -228,8 +218,7 @@ Namespace Global.Selverix
                     Dim dataset As Object = ReadOne()
                     If dataset Is Nothing Then Exit Do
                     Datasets.Add(dataset)
-                    count += 1
-                    ShowProgress(count)
+                    ShowProgress()
                 Loop
                 IsCompleted = Not IsCancelled
             Catch ex As Exception

@@ -5,9 +5,6 @@ Namespace Global.Selverix
     ''' </summary>
     Public Class Text
 
-        Private Sub New()
-        End Sub
-
 #Region "Texts"
 
         ''' <summary>Progress message while a file is read.</summary>

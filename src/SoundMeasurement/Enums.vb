@@ -6,7 +6,6 @@ Namespace SoundMeasurement
     ''' </summary>
     Public Enum MeasureRange As Integer
         ''' <summary>30 to 100 dB.</summary>
-        Low = 0
         LowRange = 0
         ''' <summary>40 to 130 dB.</summary>
         Middle = 1
@@ -28,7 +27,7 @@ Namespace SoundMeasurement
     End Enum
 
     ''' <summary>
-    ''' Time weighting. F and Fast name one value (and S, I likewise).
+    ''' Time weighting. F and Fast name one value (and S likewise).
     ''' </summary>
     Public Enum TimeWeight As Integer
         Fast = 0
@@ -36,7 +35,6 @@ Namespace SoundMeasurement
         Slow = 1
         S = 1
         Impulse = 2
-        I = 2
         Peak = 3
     End Enum
 

@@ -8,16 +8,12 @@ Namespace Mithras.UIThreadHelper
     ''' </summary>
     Public NotInheritable Class ControlHelper
 
-        Private Sub New()
-        End Sub
-
         ''' <summary>
         ''' Runs <paramref name="action"/> on the UI thread of <paramref name="control"/>: through
         ''' Invoke (waiting for it) when called from another thread, else directly. Nothing runs
         ''' once the control is disposed.
         ''' </summary>
         Public Shared Sub UIThread(ByVal control As Control, ByVal action As MethodInvoker)
-            If control Is Nothing OrElse action Is Nothing Then Return
             If control.IsDisposed OrElse control.Disposing Then Return
             If control.InvokeRequired Then
                 Try

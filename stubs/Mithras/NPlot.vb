@@ -14,13 +14,11 @@ Namespace NPlot
     ''' <summary>Edge of the plot area an x axis is drawn on.</summary>
     Public Enum XAxisPosition
         Bottom
-        Top
     End Enum
 
     ''' <summary>Edge of the plot area a y axis is drawn on.</summary>
     Public Enum YAxisPosition
         Left
-        Right
     End Enum
 
     ''' <summary>Anything a surface draws in world coordinates.</summary>
@@ -131,11 +129,6 @@ Namespace NPlot
             Return Ticks(pixels).Select(Function(t) t.Key).ToList()
         End Function
 
-        ''' <summary>A world value as shown with the pointer coordinates.</summary>
-        Friend Overridable Function FormatValue(ByVal value As Double) As String
-            Return value.ToString("0.##")
-        End Function
-
         ''' <summary>
         ''' Draws the axis line, its tick marks (outwards) and labels along one edge of the area,
         ''' skipping positions outside [limitMin, limitMax].
@@ -143,8 +136,8 @@ Namespace NPlot
         Friend Sub DrawAxis(ByVal g As Graphics, ByVal t As PlotTransform, ByVal edge As DockStyle, ByVal font As Font, ByVal limitMin As Double, ByVal limitMax As Double)
             Dim a As Rectangle = t.Area
             Dim horizontal As Boolean = edge = DockStyle.Bottom OrElse edge = DockStyle.Top
-            Dim sign As Integer = If(edge = DockStyle.Bottom OrElse edge = DockStyle.Right, 1, -1)
-            Dim baseLine As Single = If(edge = DockStyle.Bottom, a.Bottom, If(edge = DockStyle.Top, a.Top, If(edge = DockStyle.Left, a.Left, a.Right)))
+            Dim sign As Integer = If(edge = DockStyle.Bottom, 1, -1)
+            Dim baseLine As Single = If(edge = DockStyle.Bottom, a.Bottom, If(edge = DockStyle.Top, a.Top, a.Left))
             Dim pixels As Integer = If(horizontal, a.Width, a.Height)
             Dim eps As Double = (WorldMax - WorldMin) * 0.000001
             Dim inside As Func(Of Double, Boolean) = Function(v As Double) v >= Math.Max(WorldMin, limitMin) - eps AndAlso v <= Math.Min(WorldMax, limitMax) + eps
@@ -173,8 +166,7 @@ Namespace NPlot
                 Select Case edge
                     Case DockStyle.Bottom : x = p - size.Width / 2 : y = baseLine + gap
                     Case DockStyle.Top : x = p - size.Width / 2 : y = baseLine - gap - size.Height
-                    Case DockStyle.Left : x = baseLine - gap - size.Width : y = p - size.Height / 2
-                    Case Else : x = baseLine + gap : y = p - size.Height / 2
+                    Case Else : x = baseLine - gap - size.Width : y = p - size.Height / 2
                 End Select
                 g.DrawString(tick.Value, font, Brushes.Black, x, y)
             Next
@@ -223,10 +215,6 @@ Namespace NPlot
             Next
             Return result
         End Function
-
-        Friend Overrides Function FormatValue(ByVal value As Double) As String
-            Return ToDate(value).ToString("yyyy-MM-dd HH:mm:ss")
-        End Function
     End Class
 
 #End Region
@@ -258,9 +246,8 @@ Namespace NPlot
     ''' </summary>
     Public Class PlotSurface2D
 
-        Private ReadOnly Drawables As New List(Of KeyValuePair(Of Integer, IDrawable))
+        Private ReadOnly Drawables As New List(Of IDrawable)
         Private X1, X2, Y1 As Axis
-        Private ShowX As Boolean = True, ShowY As Boolean = True
 
         ''' <summary>Given to the axes this surface makes (see Axis).</summary>
         Public Property TicksIndependentOfPhysicalExtent As Boolean
@@ -296,34 +283,27 @@ Namespace NPlot
             End Get
         End Property
 
-        ''' <summary>Adds a drawable in the current world (a plot with data makes the axes if there are none).</summary>
+        ''' <summary>Adds a drawable in the current world.</summary>
         Public Sub Add(ByVal drawable As IDrawable)
-            If X1 Is Nothing AndAlso TypeOf drawable Is IPlot Then
-                Add(drawable, XAxisPosition.Bottom, YAxisPosition.Left, True, True, Nothing, Nothing, Nothing, Nothing, 0)
-            Else
-                Drawables.Add(New KeyValuePair(Of Integer, IDrawable)(0, drawable))
-            End If
+            Drawables.Add(drawable)
         End Sub
 
         ''' <summary>
-        ''' Adds a drawable and sets the world: each bound given (a Date or a number) is used, each
-        ''' Nothing is fitted to the data of all plots added so far. The axes are drawn when
-        ''' showXAxis / showYAxis; drawables are drawn in rising zOrder.
+        ''' Adds a drawable and makes new axes over a world where each bound given (a Date or a
+        ''' number) is used and each Nothing is fitted to the data of all plots added so far.
+        ''' Drawables are drawn in the order they were added.
         ''' </summary>
         Public Sub Add(ByVal drawable As IDrawable, ByVal xAxisPosition As XAxisPosition, ByVal yAxisPosition As YAxisPosition, ByVal showXAxis As Boolean, ByVal showYAxis As Boolean, ByVal xMin As Object, ByVal xMax As Object, ByVal yMin As Object, ByVal yMax As Object, ByVal zOrder As Integer)
-            Drawables.Add(New KeyValuePair(Of Integer, IDrawable)(zOrder, drawable))
-            ShowX = showXAxis : ShowY = showYAxis
-            Dim plots = Drawables.Select(Function(d) TryCast(d.Value, IPlot)).Where(Function(p) p IsNot Nothing).ToList()
+            Drawables.Add(drawable)
+            Dim plots = Drawables.OfType(Of IPlot)().ToList()
             Dim isDate As Boolean = plots.Any(Function(p) p.AbscissaIsDate)
             Dim data = plots.Select(Function(p) p.DataBounds()).Where(Function(b) b IsNot Nothing).ToList()
             Dim xr() As Double = Fit(data, 0, xMin, xMax, 0, If(isDate, 30 * TimeSpan.TicksPerSecond, 0.5))
             If isDate AndAlso data.Count = 0 AndAlso xMin Is Nothing AndAlso xMax Is Nothing Then xr = {Date.Now.Ticks, Date.Now.AddMinutes(1).Ticks}
             Dim yr() As Double = Fit(data, 2, yMin, yMax, 0.05, 1)
-            If X1 Is Nothing OrElse isDate <> TypeOf X1 Is DateTimeAxis Then
-                X1 = If(isDate, New DateTimeAxis(), New Axis())
-                X1.TicksIndependentOfPhysicalExtent = TicksIndependentOfPhysicalExtent
-            End If
-            If Y1 Is Nothing Then Y1 = New Axis() With {.TicksIndependentOfPhysicalExtent = TicksIndependentOfPhysicalExtent}
+            X1 = If(isDate, New DateTimeAxis(), New Axis())
+            X1.TicksIndependentOfPhysicalExtent = TicksIndependentOfPhysicalExtent
+            Y1 = New Axis() With {.TicksIndependentOfPhysicalExtent = TicksIndependentOfPhysicalExtent}
             X1.WorldMin = xr(0) : X1.WorldMax = xr(1)
             Y1.WorldMin = yr(0) : Y1.WorldMax = yr(1)
             OnWorldSet()
@@ -351,7 +331,7 @@ Namespace NPlot
         End Sub
 
         ''' <summary>Removes every drawable and axis.</summary>
-        Protected Sub ClearAll()
+        Public Sub Clear()
             Drawables.Clear()
             X1 = Nothing : X2 = Nothing : Y1 = Nothing
         End Sub
@@ -379,11 +359,11 @@ Namespace NPlot
             g.FillRectangle(Brushes.White, bounds)
             If X1 Is Nothing OrElse Y1 Is Nothing Then Return Nothing
             If X2 IsNot Nothing Then X2.WorldMin = X1.WorldMin : X2.WorldMax = X1.WorldMax
-            Dim left As Single = If(ShowY, Y1.Extent(g, Font, False, bounds.Height), 10)
-            Dim bottom As Single = If(ShowX, X1.Extent(g, Font, True, bounds.Width), 10)
+            Dim left As Single = Y1.Extent(g, Font, False, bounds.Height)
+            Dim bottom As Single = X1.Extent(g, Font, True, bounds.Width)
             Dim top As Single = If(X2 IsNot Nothing, X2.Extent(g, Font, True, bounds.Width), 10)
             ' Labels centred on the end ticks of the x axis reach half their width beyond the area.
-            Dim halfLabel As Single = If(ShowX AndAlso Not X1.HideTickText, X1.Ticks(bounds.Width).Select(Function(k) g.MeasureString(k.Value, Font).Width / 2).DefaultIfEmpty(0).Max() + 2, 0)
+            Dim halfLabel As Single = If(Not X1.HideTickText, X1.Ticks(bounds.Width).Select(Function(k) g.MeasureString(k.Value, Font).Width / 2).DefaultIfEmpty(0).Max() + 2, 0)
             left = Math.Max(left, halfLabel)
             Dim right As Single = Math.Max(10, halfLabel)
             Dim area As New Rectangle(CInt(bounds.Left + left), CInt(bounds.Top + top), CInt(Math.Max(1, bounds.Width - left - right)), CInt(Math.Max(1, bounds.Height - top - bottom)))
@@ -392,15 +372,15 @@ Namespace NPlot
             Dim state As GraphicsState = g.Save()
             g.SetClip(area)
             g.SmoothingMode = SmoothingMode
-            For Each d In Drawables.OrderBy(Function(k) k.Key)
-                d.Value.Draw(g, t)
+            For Each d As IDrawable In Drawables
+                d.Draw(g, t)
             Next
             g.Restore(state)
 
             Dim limits() As Double = TickLimits()
             g.DrawRectangle(Pens.Black, area)
-            If ShowX Then X1.DrawAxis(g, t, DockStyle.Bottom, Font, limits(0), limits(1))
-            If ShowY Then Y1.DrawAxis(g, t, DockStyle.Left, Font, limits(2), limits(3))
+            X1.DrawAxis(g, t, DockStyle.Bottom, Font, limits(0), limits(1))
+            Y1.DrawAxis(g, t, DockStyle.Left, Font, limits(2), limits(3))
             If X2 IsNot Nothing Then X2.DrawAxis(g, t, DockStyle.Top, Font, limits(0), limits(1))
             Return t
         End Function
@@ -424,11 +404,6 @@ Namespace NPlot
         Public Property xAxisMinimumPixelDistanceForSelect As Integer = 5
         ''' <summary>A selection lower than this (pixels) leaves the y range as it is.</summary>
         Public Property yAxisMinimumPixelDistanceForSelect As Integer = 5
-
-        ''' <summary>Removes every drawable and axis.</summary>
-        Public Sub Clear()
-            ClearAll()
-        End Sub
 
         Protected Overrides Sub OnWorldSet()
             Original = {XAxis1.WorldMin, XAxis1.WorldMax, YAxis1.WorldMin, YAxis1.WorldMax}
@@ -500,22 +475,17 @@ Namespace NPlot
             Inherits Global.NPlot.InteractivePlotSurface2D
 
             Private ReadOnly Host As Control
-            Private privatePlotCursor As CursorType
 
             Public Sub New(ByVal host As Control)
                 Me.Host = host
             End Sub
 
-            ''' <summary>True: the host shows the world coordinates under the pointer.</summary>
+            ''' <summary>Set False by the callers: no coordinates are shown under the pointer.</summary>
             Public Property ShowCoordinates As Boolean
 
             ''' <summary>The mouse cursor over the host: a cross or a hand.</summary>
-            Public Property plotCursor() As CursorType
-                Get
-                    Return privatePlotCursor
-                End Get
+            Public WriteOnly Property plotCursor() As CursorType
                 Set(ByVal value As CursorType)
-                    privatePlotCursor = value
                     Host.Cursor = If(value = CursorType.Pan, Cursors.Hand, Cursors.Cross)
                 End Set
             End Property
@@ -594,12 +564,9 @@ Namespace NPlot
             End Sub
 
             ''' <summary>The line's pen (its colour follows Color).</summary>
-            Public Property Pen As New Pen(Drawing.Color.Black)
+            Public ReadOnly Property Pen As New Pen(Drawing.Color.Black)
 
-            Public Property Color() As Color
-                Get
-                    Return Pen.Color
-                End Get
+            Public WriteOnly Property Color() As Color
                 Set(ByVal value As Color)
                     Pen.Color = value
                 End Set

@@ -16,7 +16,6 @@ Namespace Mithras.Plots
         Private LastTransform As Global.NPlot.PlotTransform
         Private Selecting, Panning, DragZooming As Boolean
         Private DownAt, LastAt As Point
-        Private Pointer As Point?
 
         Public Sub New()
             privatePlotSurface = New Global.NPlot.Swf.InteractivePlotSurface2D(Me)
@@ -54,13 +53,6 @@ Namespace Mithras.Plots
                     e.Graphics.DrawRectangle(pen, SelectionRectangle())
                 End Using
             End If
-            If PlotSurface.ShowCoordinates AndAlso Pointer.HasValue AndAlso LastTransform.Area.Contains(Pointer.Value) Then
-                Dim text As String = PlotSurface.XAxis1.FormatValue(LastTransform.WorldX(Pointer.Value.X)) & ", " & PlotSurface.YAxis1.FormatValue(LastTransform.WorldY(Pointer.Value.Y))
-                Dim size As SizeF = e.Graphics.MeasureString(text, Font)
-                Dim box As New RectangleF(LastTransform.Area.Left + 2, LastTransform.Area.Top + 2, size.Width, size.Height)
-                e.Graphics.FillRectangle(Brushes.White, box)
-                e.Graphics.DrawString(text, Font, Brushes.Black, box.Location)
-            End If
         End Sub
 
         Private Function SelectionRectangle() As Rectangle
@@ -86,7 +78,6 @@ Namespace Mithras.Plots
 
         Protected Overrides Sub OnMouseMove(ByVal e As MouseEventArgs)
             MyBase.OnMouseMove(e)
-            Pointer = e.Location
             If LastTransform IsNot Nothing Then
                 If Panning Then
                     PlotSurface.PanPixels(LastTransform, e.X - LastAt.X, e.Y - LastAt.Y)
@@ -95,7 +86,7 @@ Namespace Mithras.Plots
                 End If
             End If
             LastAt = e.Location
-            If Selecting OrElse Panning OrElse DragZooming OrElse PlotSurface.ShowCoordinates Then Invalidate()
+            If Selecting OrElse Panning OrElse DragZooming Then Invalidate()
         End Sub
 
         Protected Overrides Sub OnMouseUp(ByVal e As MouseEventArgs)
@@ -106,12 +97,6 @@ Namespace Mithras.Plots
             End If
             Selecting = False : Panning = False : DragZooming = False
             Invalidate()
-        End Sub
-
-        Protected Overrides Sub OnMouseLeave(ByVal e As EventArgs)
-            MyBase.OnMouseLeave(e)
-            Pointer = Nothing
-            If PlotSurface.ShowCoordinates Then Invalidate()
         End Sub
 
         Protected Overrides Sub OnMouseWheel(ByVal e As MouseEventArgs)

@@ -16,8 +16,8 @@ Namespace Mithras.Controls
         Private PrintFormat As StringFormat
 
         ''' <summary>
-        ''' Lays out Text(charFrom..charTo) line by line, wrapping at words, in e.MarginBounds and,
-        ''' unless measureOnly, draws it on e.Graphics. Returns the index of the first character that
+        ''' Lays out Text(charFrom..charTo) line by line, wrapping at words, in e.MarginBounds and
+        ''' draws it on e.Graphics (measureOnly is always False here). Returns the index of the first character that
         ''' did not fit (charTo + 1, or TextLength, when everything fitted).
         ''' </summary>
         Public Function FormatRange(ByVal measureOnly As Boolean, ByVal e As PrintPageEventArgs, ByVal charFrom As Integer, ByVal charTo As Integer) As Integer
@@ -32,16 +32,14 @@ Namespace Mithras.Controls
             End If
             Dim lineHeight As Single = Font.GetHeight(g)
             Dim y As Single = area.Top
-            Dim pos As Integer = Math.Max(0, charFrom)
+            Dim pos As Integer = charFrom
             Using brush As New SolidBrush(ForeColor)
                 ' At least one line goes on each page, so a page lower than a line still advances.
                 While pos < endIndex AndAlso (y = area.Top OrElse y + lineHeight <= area.Bottom)
                     Dim paragraphEnd As Integer = text.IndexOfAny({ControlChars.Cr, ControlChars.Lf}, pos, endIndex - pos)
                     If paragraphEnd < 0 Then paragraphEnd = endIndex
                     Dim lineEnd As Integer = FitLine(g, text, pos, paragraphEnd, area.Width)
-                    If Not measureOnly Then
-                        g.DrawString(text.Substring(pos, lineEnd - pos), Font, brush, area.Left, y, PrintFormat)
-                    End If
+                    g.DrawString(text.Substring(pos, lineEnd - pos), Font, brush, area.Left, y, PrintFormat)
                     y += lineHeight
                     pos = lineEnd
                     If pos = paragraphEnd AndAlso pos < endIndex Then

@@ -80,13 +80,13 @@ Namespace Global.Selverix.Communication
         ''' Starts an attempt: <paramref name="priorPort"/> first, then the given ports (or every port).
         ''' </summary>
         Public Sub Connect(ByVal priorPort As String)
-            If privateEnabled OrElse Protocol Is Nothing Then Return
+            If privateEnabled Then Return
             Dim ports As New List(Of String)
             If Not String.IsNullOrEmpty(priorPort) Then ports.Add(priorPort)
             Dim others As String() = CheckedPorts
             If others Is Nothing Then others = System.IO.Ports.SerialPort.GetPortNames()
             For Each portName As String In others
-                If Not String.IsNullOrEmpty(portName) AndAlso Not ports.Contains(portName) Then ports.Add(portName)
+                If Not ports.Contains(portName) Then ports.Add(portName)
             Next
             Cancelled = False
             privateEnabled = True

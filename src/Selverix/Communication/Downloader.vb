@@ -114,7 +114,7 @@ Namespace Global.Selverix.Communication
         ''' cancel, an error (a message is shown) or a lost link.
         ''' </summary>
         Public Function Download() As IList
-            If privateEnabled OrElse Protocol Is Nothing OrElse Not Protocol.IsOnline Then Return Nothing
+            If privateEnabled OrElse Not Protocol.IsOnline Then Return Nothing
             privateDatasets.Clear()
             privateIndex = 0
             privateItemCount = 0
@@ -238,7 +238,6 @@ Namespace Global.Selverix.Communication
         ''' Detaches the device-information handler; called once ItemCount is known.
         ''' </summary>
         Protected Sub RemoveHandlerFromDeviceInformationResponse()
-            If Protocol Is Nothing Then Return
             RemoveHandler Protocol.ResponseDeviceInformation, AddressOf OnResponseDeviceInformation
             DeviceInformationHandled = True
         End Sub
@@ -255,7 +254,6 @@ Namespace Global.Selverix.Communication
         End Sub
 
         Private Sub RemoveHandlers()
-            If Protocol Is Nothing Then Return
             RemoveHandlerFromProtocol()
             RemoveHandlerFromDeviceInformationResponse()
             RemoveHandlerFromDatasetsResponse()

@@ -204,7 +204,6 @@ Namespace Global.Selverix.Communication
         ''' A new request of the same command replaces the pending one. Nothing is sent while the port is closed.
         ''' </summary>
         Public Sub SendRequest(ByVal request As Requests.Request)
-            If request Is Nothing Then Return
             Dim frame As Byte() = MakeFrame(request.Command, request.Payload)
             Dim currentPort As SerialPort
             SyncLock SyncRoot

@@ -5,7 +5,6 @@ Namespace Global.Selverix.Communication.Requests
     ''' </summary>
     Public Class Request
 
-        Private Shared ReadOnly EmptyPayload As Byte() = New Byte() {}
         Private ReadOnly privateCommand As Integer
         Private ReadOnly privatePayload As Byte()
 
@@ -13,15 +12,14 @@ Namespace Global.Selverix.Communication.Requests
         ''' Creates a request without payload.
         ''' </summary>
         Public Sub New(ByVal command As Integer)
-            Me.New(command, Nothing)
+            Me.New(command, New Byte() {})
         End Sub
 
         ''' <summary>
-        ''' Creates a request carrying <paramref name="payload"/> (Nothing = no payload).
+        ''' Creates a request carrying <paramref name="payload"/>.
         ''' </summary>
         Public Sub New(ByVal command As Integer, ByVal payload As Byte())
             privateCommand = command
-            If payload Is Nothing Then payload = EmptyPayload
             privatePayload = payload
         End Sub
 

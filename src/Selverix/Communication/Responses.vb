@@ -76,7 +76,6 @@ Namespace Global.Selverix.Communication.Responses
         ''' </summary>
         Public ReadOnly Property ResponseData() As Object
             Get
-                If privateResponse Is Nothing Then Return Nothing
                 Return privateResponse.ParsedData
             End Get
         End Property

@@ -35,21 +35,11 @@ Namespace Global.Selverix.Painting
         Protected ReadOnly Property IsDisposed As Boolean
 
         ''' <summary>
-        ''' The bitmap the picture box shows, drawn on in place. A picture that cannot be drawn on
-        ''' (none, or indexed colours) is first replaced by a copy that can.
+        ''' The bitmap the picture box shows, drawn on in place.
         ''' </summary>
         Protected ReadOnly Property Surface As Bitmap
             Get
-                Dim bmp As Bitmap = TryCast(PictureBox.Image, Bitmap)
-                If bmp Is Nothing OrElse (bmp.PixelFormat And System.Drawing.Imaging.PixelFormat.Indexed) <> 0 Then
-                    If bmp Is Nothing Then
-                        bmp = New Bitmap(Math.Max(1, PictureBox.ClientSize.Width), Math.Max(1, PictureBox.ClientSize.Height))
-                    Else
-                        bmp = New Bitmap(bmp)
-                    End If
-                    PictureBox.Image = bmp
-                End If
-                Return bmp
+                Return CType(PictureBox.Image, Bitmap)
             End Get
         End Property
 
@@ -61,7 +51,6 @@ Namespace Global.Selverix.Painting
         ''' A copy of image whose pixels of transparentColor are transparent.
         ''' </summary>
         Protected Shared Function MakeTransparentCopy(ByVal image As Bitmap, ByVal transparentColor As Color) As Bitmap
-            If image Is Nothing Then Return Nothing
             Dim copy As New Bitmap(image)
             copy.MakeTransparent(transparentColor)
             Return copy
@@ -93,7 +82,7 @@ Namespace Global.Selverix.Painting
         ''' Draws bitmap pixel for pixel with its top-left corner at location.
         ''' </summary>
         Protected Shared Sub DrawBitmap(ByVal g As Graphics, ByVal bitmap As Bitmap, ByVal location As Point)
-            If bitmap IsNot Nothing Then g.DrawImage(bitmap, New Rectangle(location, bitmap.Size))
+            g.DrawImage(bitmap, New Rectangle(location, bitmap.Size))
         End Sub
 
         ''' <summary>

@@ -93,7 +93,6 @@ Namespace Global.Selverix.Utilities
         ''' values with one entry a column, missing ones added from makeDefault.
         ''' </summary>
         Private Function Fill(ByVal values As StringCollection, ByVal makeDefault As Func(Of Integer, String)) As StringCollection
-            If values Is Nothing Then values = New StringCollection()
             For i As Integer = values.Count To ColumnNames.Length - 1
                 values.Add(makeDefault(i))
             Next
