@@ -1,8 +1,8 @@
 Imports Selverix.Devices.SoundMeasurement
 
 ''' <summary>
-''' The shared pieces of the binary record layouts (PROTOCOL.md): the same bytes go on the wire
-''' and into the program's binary files.
+''' The shared pieces of the binary record layouts (protocol description at the top of
+''' src/Communication/Protocol.vb): the same bytes go on the wire and into the program's binary files.
 ''' </summary>
 Public Module BinaryRecord
 

@@ -248,9 +248,12 @@ Public Class NoiseDataListForm
     Private NoiseDoseReport As Mithras.Controls.RichTextBoxEx
     Private Function GetSelectedNoiseDoseReport() As Mithras.Controls.RichTextBoxEx
         ' Key is the dataset's position in NoiseDoseList, so the report is built from the original
-        ' list entry, not from the sorted copy. At least one row must be selected;
+        ' list entry, not from the sorted copy. The row is read as RetrieveVirtualItem shows it
+        ' (from the end when descending). At least one row must be selected;
         ' SelectedIndices.Item(0) throws when none is.
-        Dim Index = SortedNoiseDataListItems.Item(NoiseDataListView.SelectedIndices.Item(0)).Key
+        Dim Index = NoiseDataListView.SelectedIndices.Item(0)
+        If ListItemSortOrder = SortOrder.Descending Then Index = SortedNoiseDataListItems.Count - Index - 1
+        Index = SortedNoiseDataListItems.Item(Index).Key
         Dim userInformation As New Selverix.Devices.NoiseMeasurement.UserInformation(My.Settings.UserCompanyName, My.Settings.UserWearerName, My.Settings.UserLocation, My.Settings.UserDepartment, My.Settings.UserJobFunction, My.Settings.UserPayrollNumber, My.Settings.UserIdNumber, My.Settings.UserNote)
         GetSelectedNoiseDoseReport = NoiseDoseDataset.ToReport(NoiseDoseList(Index), userInformation, NoiseDoseList.MeterConfig.DeviceSerial)
     End Function

@@ -68,13 +68,16 @@ Public Class ProtocolTests
     End Sub
 
     <Fact>
-    Public Sub UnansweredRequest_TimesOut_AndClosedLinkGoesOfflineOnce()
+    Public Sub UnansweredRequest_TimesOut_AndClosedLinkGoesOfflineOnce_ThenItsPortReadsClosed()
         Dim silentLink As New MeterLink("0x24")
         Try
             Using p As Protocol = OpenOnline(silentLink.Port)
-                Dim failed As Selverix.Communication.Requests.Request = Nothing, offline As Integer
+                Dim failed As Selverix.Communication.Requests.Request = Nothing, offline As Integer, status As Selverix.Communication.CommunicationStatus
                 AddHandler p.RequestFailed, Sub(s, r) failed = r
-                AddHandler p.Offline, Sub(s, e) Interlocked.Increment(offline)
+                AddHandler p.Offline, Sub(s, e)
+                                          Interlocked.Increment(offline)
+                                          status = p.CommunicationStatus
+                                      End Sub
                 Dim ask As New Request(RequestCommand.GetOffsetSettings)
                 p.SendRequest(ask)
                 Assert.True(p.IsSendingRequest(RequestCommand.GetOffsetSettings))
@@ -88,9 +91,11 @@ Public Class ProtocolTests
                                                     If Not p.IsSendingRequest(RequestCommand.QueryInstantSoundData) Then p.SendRequest(New Request(RequestCommand.QueryInstantSoundData))
                                                     Return offline > 0
                                                 End Function, 10000))
+                Assert.Equal(1, offline)
+                ' Giving the port up (as Connect does when nothing answers) is told by Offline too.
                 p.ClosePort()
                 Assert.False(p.IsOnline)
-                Assert.Equal(1, offline)
+                Assert.Equal(Selverix.Communication.CommunicationStatus.Closed, status)
             End Using
         Finally
             silentLink.Dispose()
@@ -101,6 +106,10 @@ Public Class ProtocolTests
     Public Sub Recorder_WritesAtItsInterval_AFileTheReaderReadsBack()
         Dim fileName As String = Path.GetTempFileName()
         Try
+            ' A file that exists (its replacing was confirmed in the save dialog) holds one old dataset.
+            Using old As New StreamWriter(fileName)
+                Call New SoundLevelDataset(50.0, MeasureRange.High, RecordKind.Max, TimeWeight.Slow, FrequencyWeight.A, Date.Now).Write(old)
+            End Using
             Using p As Protocol = OpenOnline(Link.Port), recorder As New Communication.AutoRecord(p, fileName, 1)
                 recorder.Interval = 0.5
                 recorder.Start()

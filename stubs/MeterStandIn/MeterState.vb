@@ -1,5 +1,6 @@
 ' Stand-in for the meter (a device), written for this program's tests and tries; not part of the program.
-' The meter's state and its answers to the requests of PROTOCOL.md.
+' The meter's state and its answers to the requests of the protocol (described at the top of
+' src/Communication/Protocol.vb).
 '
 ' LCD display data bits used (symbol numbers of the LCD table in MainForm.vb):
 '   16 OVER (live level over range)     144 UND (under range)         90 ALARM (level >= alarm SPL)

@@ -1,7 +1,8 @@
 ' Stand-in for the meter (a device), written for this program's tests and tries; not part of the program.
 ' Usage: mono MeterStandIn.exe <device path> <data file> [--ignore 0xNN]
 ' Opens the meter end of the serial link (e.g. /tmp/meter, see stubs/SerialLink), speaks the meter's
-' side of PROTOCOL.md and prints "ready", then one line per request received: the command name,
+' side of the protocol (described at the top of src/Communication/Protocol.vb) and prints "ready",
+' then one line per request received: the command name,
 ' followed by its arguments for some (e.g. "ReadSoundDatasets 0 50", "SendKeyStatus Up").
 ' --ignore 0xNN: requests with that command code are printed ("<name> (ignored)") but never answered.
 ' While no request other than SetQuietMode (the PC's answer to a report) has arrived for 2 s, it sends

@@ -1,11 +1,12 @@
 ' Stand-in for the meter (a device), written for this program's tests and tries; not part of the program.
-' The meter's binary records (layouts of PROTOCOL.md) and the reader of the stand-in's data file.
+' The meter's binary records (layouts of the protocol described at the top of
+' src/Communication/Protocol.vb) and the reader of the stand-in's data file.
 '
 ' Data file: plain text, one record a line, fields separated by blanks, '#' starts a comment.
 ' Dates are written yyyy-MM-ddTHH:mm:ss. A level is a dB number (invariant culture) or OL / UL / --.
 '   S <date> <level> <range> <kind> <time weight> <frequency weight>
 '       a stored sound dataset; range Low|Mid|High, kind Real|Max|Min|Peak, time weight F|S|I|P,
-'       frequency weight A|C|Z (the index numbers of PROTOCOL.md are accepted too).
+'       frequency weight A|C|Z (the wire's index numbers, top of src/Communication/Protocol.vb, are accepted too).
 '   N <rule> <begin> <end> <elapsed s> <start reason> <stop reason> <9 doses in %, comma-separated>
 '     <SPL max level@date> <SPL min level@date> <peak max level@date> <hours>
 '     <L5,L10,L50,L90,L95> <LEQ> <SEL> <LEP> <TWA> <LAVG>

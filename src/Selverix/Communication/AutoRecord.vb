@@ -109,13 +109,13 @@ Namespace Global.Selverix.Communication
 #Region "Start, Stop"
 
         ''' <summary>
-        ''' Opens the file (appending) and starts recording; OpenFileError when it cannot be opened.
+        ''' Opens the file (replacing it) and starts recording; OpenFileError when it cannot be opened.
         ''' </summary>
         Public Sub Start()
             If privateEnabled Then Return
             Context = SynchronizationContext.Current
             Try
-                Writer = New System.IO.StreamWriter(FileName, True, System.Text.Encoding.Default)
+                Writer = New System.IO.StreamWriter(FileName, False, System.Text.Encoding.Default)
             Catch ex As Exception
                 Dim args As New Global.Selverix.Errors.ErrorEventArgs(Selverix.Text.GetOpenFileErrorMessage(FileName, ex))
                 Post(Sub() RaiseEvent OpenFileError(Me, args))

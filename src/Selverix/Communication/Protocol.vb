@@ -44,7 +44,7 @@ Namespace Global.Selverix.Communication
 
         ''' <summary>Raised when the device answers for the first time after the port opened or after Offline.</summary>
         Public Event Online As EventHandler
-        ''' <summary>Raised once when the device stops answering or the port closes.</summary>
+        ''' <summary>Raised once when the device stops answering, and when the port it answered on closes.</summary>
         Public Event Offline As EventHandler
         ''' <summary>Raised with the device information (ResponseData: Selverix.Devices.DeviceInformation).</summary>
         Public Event ResponseDeviceInformation(ByVal sender As Object, ByVal e As Responses.ResponseEventArgs)
@@ -67,6 +67,7 @@ Namespace Global.Selverix.Communication
         Private Reader As Thread
         Private privatePortName As String = ""
         Private privateIsOnline As Boolean
+        Private HasAnswered As Boolean
         Private TimeoutCount As Integer
 
 #End Region
@@ -152,6 +153,7 @@ Namespace Global.Selverix.Communication
                 Reader = newReader
                 privatePortName = portName
                 privateIsOnline = False
+                HasAnswered = False
                 TimeoutCount = 0
                 Pending.Clear()
             End SyncLock
@@ -160,7 +162,7 @@ Namespace Global.Selverix.Communication
         End Function
 
         ''' <summary>
-        ''' Closes the port (if open); raises Offline when the device was online.
+        ''' Closes the port (if open); raises Offline when the device answered on it.
         ''' </summary>
         Public Sub ClosePort()
             ClosePort(Nothing)
@@ -180,8 +182,9 @@ Namespace Global.Selverix.Communication
                 Port = Nothing
                 Reader = Nothing
                 Pending.Clear()
-                wasOnline = privateIsOnline
+                wasOnline = HasAnswered
                 privateIsOnline = False
+                HasAnswered = False
             End SyncLock
             ' The reader ends within its poll time; it must be gone before the port closes, or a
             ' read still under way could take bytes from the next port that gets the same handle.
@@ -321,6 +324,7 @@ Namespace Global.Selverix.Communication
                 TimeoutCount = 0
                 wentOnline = Not privateIsOnline
                 privateIsOnline = True
+                HasAnswered = True
                 If command = UnknownCommand Then
                     If payload.Length > 0 AndAlso Pending.TryGetValue(payload(0), failed) Then Pending.Remove(payload(0))
                 Else
