@@ -174,7 +174,7 @@ Namespace Global.Selverix.Communication
         Private Sub ClosePort(ByVal only As SerialPort)
             Dim oldPort As SerialPort
             Dim oldReader As Thread
-            Dim wasOnline As Boolean
+            Dim hadAnswered As Boolean
             SyncLock SyncRoot
                 oldPort = Port
                 If oldPort Is Nothing OrElse (only IsNot Nothing AndAlso only IsNot oldPort) Then Return
@@ -182,7 +182,7 @@ Namespace Global.Selverix.Communication
                 Port = Nothing
                 Reader = Nothing
                 Pending.Clear()
-                wasOnline = HasAnswered
+                hadAnswered = HasAnswered
                 privateIsOnline = False
                 HasAnswered = False
             End SyncLock
@@ -195,7 +195,7 @@ Namespace Global.Selverix.Communication
             Catch ex As Exception
             End Try
             oldPort.Dispose()
-            If wasOnline Then Raise(Sub() RaiseEvent Offline(Me, EventArgs.Empty))
+            If hadAnswered Then Raise(Sub() RaiseEvent Offline(Me, EventArgs.Empty))
         End Sub
 
 #End Region
