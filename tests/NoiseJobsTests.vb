@@ -12,8 +12,11 @@ Public Class NoiseJobsTests
 
     <Fact>
     Public Sub OpenedDatasets_AreListedUnderTheirSource_SortedByTheClickedColumn()
+        Dim settings As Object = GetType(Meter).Assembly.GetType("Selverix.Devices.My.MySettings").GetProperty("Default").GetValue(Nothing)
+        settings("NoiseDataFormLocation") = New Point(10, 20)
         Using form As NoiseDataListForm = Shown("doses.ndd", {StartReason.PC, StartReason.Key, StartReason.Schedule})
             Assert.True(form.Visible)
+            Assert.Equal(New Point(10, 20), form.Location)
             Assert.StartsWith("doses.ndd - ", form.Text)
             Assert.Equal({"1", "2", "3"}, Rows(form))
             Dim list As ListView = CType(form.Controls.Find("NoiseDataListView", True)(0), ListView)
