@@ -350,7 +350,7 @@ Public Class MainForm
   ''' The format is count/capacity, e.g. 3 stored out of 100 shows "3/100".
   ''' </summary>
   Private Sub ShowStatusBAR_NdmRecordCount()
-    If Meter.IsOnline AndAlso Meter.Information.SLMEnabled Then
+    If Meter.IsOnline Then
       Dim countText As String = ""
       If Meter.Protocol.IsOnline Then
         countText = String.Format("{0}/{1}", Meter.Information.NdmCount, Meter.Information.NdmCapacity)

@@ -183,41 +183,10 @@ Module Misc
     End Function
 
     Public Function GetDecimalPlaceLength(Value As Single) As Integer
-        Dim String_Value As String = CStr(Value)
-        ' CStr uses the current culture, so only a '.' separator is found. For example, 12.345
-        ' gives "12.345", with the dot at index 2, and 6 - 2 - 1 = 3 places.
-        Dim Res As Integer = String_Value.IndexOf("."c)
-
-        If Res >= 0 Then
-            Res = String_Value.Length - Res - 1
-        End If
-
-        If CDbl(String_Value) < 0 Then
-            Res -= 1
-        End If
-
-        Return Res
-    End Function
-
-    Public Function GetDecimalPlaceLength(Value As Double) As Integer
-        Dim String_Value As String = CStr(Value)
-        Dim Res As Integer = String_Value.IndexOf("."c)
-
-        If Res >= 0 Then
-            Res = String_Value.Length - Res - 1
-        End If
-
-        If CDbl(String_Value) < 0 Then
-            Res -= 1
-        End If
-
-        Return Res
-    End Function
-
-    Public Function GetDecimalPlaceLength(Value As Decimal) As Integer
-        Dim String_Value As String = CStr(Value)
-        ' Decimal keeps its scale in its text, so 1.50D gives "1.50" and 2 places. Text without a
-        ' '.' returns 0.
+        Dim String_Value As String = Value.ToString(Globalization.CultureInfo.InvariantCulture)
+        ' The invariant culture always writes a '.' separator. For example, 12.345 gives "12.345",
+        ' with the dot at index 2, and 6 - 2 - 1 = 3 places. A minus sign stands before the dot, so
+        ' it is not counted. Text without a '.' returns 0.
         Dim Res As Integer = String_Value.IndexOf("."c)
 
         If Res >= 0 Then
@@ -226,8 +195,32 @@ Module Misc
             Return 0
         End If
 
-        If CDbl(String_Value) < 0 Then
-            Res -= 1
+        Return Res
+    End Function
+
+    Public Function GetDecimalPlaceLength(Value As Double) As Integer
+        Dim String_Value As String = Value.ToString(Globalization.CultureInfo.InvariantCulture)
+        Dim Res As Integer = String_Value.IndexOf("."c)
+
+        If Res >= 0 Then
+            Res = String_Value.Length - Res - 1
+        Else
+            Return 0
+        End If
+
+        Return Res
+    End Function
+
+    Public Function GetDecimalPlaceLength(Value As Decimal) As Integer
+        Dim String_Value As String = Value.ToString(Globalization.CultureInfo.InvariantCulture)
+        ' Decimal keeps its scale in its text, so 1.50D gives "1.50" and 2 places. Text without a
+        ' '.' returns 0.
+        Dim Res As Integer = String_Value.IndexOf("."c)
+
+        If Res >= 0 Then
+            Res = String_Value.Length - Res - 1
+        Else
+            Return 0
         End If
 
         Return Res

@@ -53,6 +53,14 @@ Partial Public Class NoiseDataGraphForm
         NoiseDataPlot.PlotSurface.ShowCoordinates = False
     End Sub
 
+    ''' <summary>
+    ''' Detaches from the protocol so readings stop reaching this form after it closes.
+    ''' </summary>
+    Private Sub NoiseDataGraphForm_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+        RealtimeSoundGraphTimer.Stop()
+        RemoveHandlerFromProtocol()
+    End Sub
+
 #End Region
 #Region "NPlot"
 
@@ -120,6 +128,8 @@ Partial Public Class NoiseDataGraphForm
 #Region "Start"
 
     Public Sub BeginRealTimeNoiseData(ByVal protocol As Protocol)
+        ' Detached from the protocol it had, so starting again with another leaves none behind.
+        RemoveHandlerFromProtocol()
         Me.Protocol = protocol
         Me.NewRealtimeSoundDataset = New SoundLevelDataset
         Me.LastValidSoundDataset = New SoundLevelDataset

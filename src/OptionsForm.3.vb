@@ -517,11 +517,9 @@ Partial Public Class OptionsForm
         If Me.IsOnline AndAlso Me.Status = MyStatus.Normal _
             AndAlso Me.OffsetRangeComboBox.SelectedIndex >= 0 _
             AndAlso Me.OffsetFrequencyWeightComboBox.SelectedIndex >= 0 Then
-            ' The entered value goes to all three ranges of the selected weight, e.g. weight 1 and
-            ' a value of 0.5 set NowOffset(0,1), (1,1) and (2,1) to 0.5.
-            For range As Integer = 0 To 2
-                Me.NowOffset(range, Me.OffsetFrequencyWeightComboBox.SelectedIndex) = CDbl(Me.OffsetNumericUpDown.Value)
-            Next
+            ' The entered value goes to the selected range and weight only, e.g. range 0, weight 1
+            ' and a value of 0.5 set NowOffset(0,1) to 0.5.
+            Me.NowOffset(Me.OffsetRangeComboBox.SelectedIndex, Me.OffsetFrequencyWeightComboBox.SelectedIndex) = CDbl(Me.OffsetNumericUpDown.Value)
         End If
         Me.ApplyButton.Enabled = Me.IsChanged
     End Sub

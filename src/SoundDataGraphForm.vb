@@ -112,6 +112,8 @@ Public Class SoundDataGraphForm
     Private Protocol As Protocol
 
     Public Overloads Sub BeginRealTimeSoundData(ByVal protocol As Protocol)
+        ' Detached from the protocol it had, so starting again with another leaves none behind.
+        RemoveHandlerFromProtocol()
         Me.Protocol = protocol
         BeginRealTimeSoundData()
     End Sub

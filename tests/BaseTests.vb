@@ -70,6 +70,20 @@ Public Class BaseTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub DecimalPlaces_AreTheDigitsAfterTheSeparator_WhateverTheSignOrCulture()
+        Dim misc As Type = GetType(Selverix.Devices.MainForm).Assembly.GetType("Selverix.Devices.Misc")
+        Dim places = Function(value As Object) CInt(misc.GetMethod("GetDecimalPlaceLength", {value.GetType()}).Invoke(Nothing, {value}))
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Try
+            Assert.Equal({3, 3, 3, 0, 0}, {places(-12.345F), places(-12.345), places(-12.345D), places(12.0F), places(12.0)})
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+            Assert.Equal({3, 3, 3}, {places(12.345F), places(12.345), places(12.345D)})
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+    End Sub
+
     ''' <summary>Calls a control's protected On… method, as a user's action does.</summary>
     Friend Shared Sub Raise(control As Control, method As String, e As EventArgs)
         control.GetType().GetMethod(method, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(control, {e})

@@ -119,6 +119,10 @@ Public Class MainJobsTests
                 Dim chart As Form = Application.OpenForms.OfType(Of NoiseDataGraphForm)().Single()
                 ' Bars rise from the 0 dB line once readings are counted (a tick throwing fails the wait).
                 Assert.True(MeterLink.WaitUntil(Function() BluePixels(chart, "NoiseDataPlot") > 500))
+                ' Closed, the chart takes no more readings from the protocol.
+                Item(form, "ToolStrip1", "ViewNoiseChartToolStripButton").PerformClick()
+                Dim handlers As [Delegate] = CType(GetType(Protocol).GetField("ResponseNowSoundDatasetEvent", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(form.Meter.Protocol), [Delegate])
+                Assert.DoesNotContain(handlers.GetInvocationList(), Function(d) d.Target Is chart)
             End Sub)
     End Sub
 

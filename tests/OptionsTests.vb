@@ -13,6 +13,9 @@ Public Class OptionsTests
 
     <Fact>
     Public Sub Download_FillsEveryPageFromTheMetersReplies()
+        Dim settings As Object = GetType(Meter).Assembly.GetType("Selverix.Devices.My.MySettings").GetProperty("Default").GetValue(Nothing)
+        Dim recordedColor As Color = settings("RecordedSoundGraphColor")
+        settings("RecordedSoundGraphColor") = Color.Red
         WithOptions(Sub(meter)
                         Dim offsets(2, 2) As Double
                         offsets(0, 1) = 1.5 : offsets(1, 1) = 1.5 : offsets(2, 1) = 1.5
@@ -35,6 +38,13 @@ Public Class OptionsTests
                         Assert.Equal(4, Find(form, "DoseExchangeRateComboBox").SelectedValue)
                         Assert.Equal(75D, Find(form, "DoseThresholdNumericUpDown").Value)
                         Assert.False(Find(form, "ApplyButton").Enabled)
+                        ' An offset entered for one range leaves the other ranges' offsets as they are.
+                        Find(form, "OffsetNumericUpDown").Value = 3D
+                        Find(form, "OffsetRangeComboBox").SelectedIndex = 1
+                        Assert.Equal(1.5D, Find(form, "OffsetNumericUpDown").Value)
+                        ' The PC page shows the recorded graph's own colour.
+                        Assert.Equal(Color.Red.ToArgb(), Find(form, "RecordedSoundGraphColorPictureBox").BackColor.ToArgb())
+                        settings("RecordedSoundGraphColor") = recordedColor
                     End Sub)
     End Sub
 
