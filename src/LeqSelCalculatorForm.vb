@@ -11,7 +11,7 @@ Public Class LeqSelCalculatorForm
     ''' The owner must be the SoundDataListForm that opened this dialog; it is read here, before
     ''' InitialForm uses it.
     ''' </summary>
-    Private Sub LeqSelForm_Load(sender As Object, e As EventArgs) Handles Me.Load
+    Private Sub LeqSelCalculatorForm_Load(sender As Object, e As EventArgs) Handles Me.Load
 
         SoundDataForm = Me.Owner
 
@@ -68,9 +68,9 @@ Public Class LeqSelCalculatorForm
 
     Private Sub GetSelectedPeriodOfTime(ByRef firstDateTime As DateTime, ByRef lastDateTime As DateTime)
 
-        Dim AAA As Object = Aggregate item In SoundDataForm.GetSelectedSoundDataListItem
+        Dim dateRange As Object = Aggregate item In SoundDataForm.GetSelectedSoundDataListItem
                             Into Min(item.Value.DateTime), Max(item.Value.DateTime)
-        With AAA
+        With dateRange
 
             firstDateTime = .Min
             lastDateTime = .Max
@@ -82,9 +82,9 @@ Public Class LeqSelCalculatorForm
 
 #Region "Leq 계산과 Sel 계산"
 
-    Private Sub ConvertButton_Click(sender As Object, e As EventArgs) Handles CalculateButton.Click
+    Private Sub CalculateButton_Click(sender As Object, e As EventArgs) Handles CalculateButton.Click
 
-        Dim items() As SoundLevelDataset = GetSelectedSoundDatatsets()
+        Dim items() As SoundLevelDataset = GetSelectedSoundDatasets()
 
         If items Is Nothing OrElse items.Length = 0 Then
             '여기서는 데이터가 없는 경우로
@@ -101,24 +101,24 @@ Public Class LeqSelCalculatorForm
             Exit Sub
         Else
             '여기서는 2개의 데이터가 이상 있는 것이다.
-            Dim DD As Double = Math.Round(GetLEQ(items), 1)
+            Dim leq As Double = Math.Round(GetLEQ(items), 1)
 
-            Dim newSecond = DateAndTime.DateDiff(Microsoft.VisualBasic.DateInterval.Second, _
+            Dim spanSeconds = DateAndTime.DateDiff(Microsoft.VisualBasic.DateInterval.Second, _
                                                  items(0).DateTime, _
                                                  items(items.Length - 1).DateTime)
             ' SEL is computed from the Leq already rounded to 0.1 dB, over the same span in
             ' seconds that GetLEQ divides by.
-            Dim EE As Double = Math.Round(GetSEL(DD, newSecond), 1)
+            Dim sel As Double = Math.Round(GetSEL(leq, spanSeconds), 1)
 
-            Me.LeqTextBox.Text = DD.ToString
-            Me.SelTextBox.Text = EE.ToString
+            Me.LeqTextBox.Text = leq.ToString
+            Me.SelTextBox.Text = sel.ToString
 
         End If
 
     End Sub
 
     '선택된 소음 데이터 Dataset을 가져옴
-    Private Function GetSelectedSoundDatatsets() As SoundLevelDataset()
+    Private Function GetSelectedSoundDatasets() As SoundLevelDataset()
 
         ' The date comes from the date picker and the time of day from the time picker, without
         ' milliseconds.
@@ -143,12 +143,12 @@ Public Class LeqSelCalculatorForm
 
         ' Both ends are inclusive. The sort is needed because GetLEQ and the caller take
         ' consecutive differences and the first and last items as the span.
-        Dim BBB = From item In SoundDataForm.GetSelectedSoundDataListItem _
+        Dim selectedDatasets = From item In SoundDataForm.GetSelectedSoundDataListItem _
                   Where item.Value.DateTime >= firstDateTime AndAlso item.Value.DateTime <= lastDateTime
                   Select item.Value
                   Order By Value.DateTime
 
-        Return BBB.ToArray
+        Return selectedDatasets.ToArray
 
     End Function
 

@@ -856,7 +856,7 @@ Public Class MainForm
   ''' <summary>
   ''' ResizeEnd also fires after the user finishes moving the form, so the last position is saved.
   ''' </summary>
-  Private Sub MainForm_ResizeBegin(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.ResizeEnd
+  Private Sub MainForm_ResizeEnd(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.ResizeEnd
     My.Settings.MainFormLocation = Me.Location
   End Sub
 

@@ -240,8 +240,8 @@ Public Class Meter
             End Get
         End Property
 
-        ''' <summary>The microphone's serial number (the name is spelled as its caller spells it).</summary>
-        Public ReadOnly Property MicrophoneSerail As String
+        ''' <summary>The microphone's serial number.</summary>
+        Public ReadOnly Property MicrophoneSerial As String
             Get
                 Return _MicrophoneSerial
             End Get
@@ -261,7 +261,7 @@ Public Class Meter
         ''' <summary>Writes the three strings Read reads.</summary>
         Public Sub Write(ByVal w As System.IO.BinaryWriter)
             w.Write(MeterSerial)
-            w.Write(MicrophoneSerail)
+            w.Write(MicrophoneSerial)
             w.Write(DoseSerial)
         End Sub
 

@@ -199,7 +199,7 @@ Partial Public Class NoiseDataGraphForm
         End If
         NewRealtimeSoundDataset.ToUseless()
 
-        Dim rnp(StatisticalNoiseLevelPercentage.Length - 1) As Double
+        Dim levels(StatisticalNoiseLevelPercentage.Length - 1) As Double
 
         ' Walks from overload down to underload, adding bin counts until at least the given share
         ' of all readings lies at or above bin m. With 100 readings, 5% stops once 5 readings are
@@ -209,23 +209,23 @@ Partial Public Class NoiseDataGraphForm
         For i As Integer = 0 To StatisticalNoiseLevelPercentage.Length - 1 Step 1
             ' CInt rounds. With one reading, 1 * 0.05 rounds to 0, the loop exits at once and m
             ' stays at OverloadIndex.
-            Dim ln As Integer = CInt(SoundLevelCounterAll * StatisticalNoiseLevelPercentage(i))
+            Dim needed As Integer = CInt(SoundLevelCounterAll * StatisticalNoiseLevelPercentage(i))
             Do
-                If (counter >= ln) Then Exit Do
+                If (counter >= needed) Then Exit Do
                 m -= 1
                 counter += SoundLevelCounter(m)
             Loop While (m <> 0)
             ' 300 marks overload and -100 marks underload. Otherwise bin 554 gives (554 - 1 + 100)
             ' / 10 = 65.3 dB.
             If (m = OverloadIndex) Then
-                rnp(i) = 300
+                levels(i) = 300
             ElseIf (m = 0) Then
-                rnp(i) = -100
+                levels(i) = -100
             Else
-                rnp(i) = (m - 1 + MinValueX10) / 10
+                levels(i) = (m - 1 + MinValueX10) / 10
             End If
         Next i
-        DrawChart(rnp)
+        DrawChart(levels)
     End Sub
 
 #End Region

@@ -47,7 +47,7 @@ Partial Public Class OptionsForm
 
             With .DeviceSerial
                 MeterSerialTextBox.Text = .MeterSerial
-                MicroPhoneSerialTextBox.Text = .MicrophoneSerail
+                MicroPhoneSerialTextBox.Text = .MicrophoneSerial
                 DoseSerialTextBox.Text = .DoseSerial
             End With
         End With
@@ -126,7 +126,7 @@ Partial Public Class OptionsForm
         End If
     End Sub
 
-    Private Sub MeterAutoRecordCheckBox_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles MeterAutoLoggingCheckBox.CheckedChanged
+    Private Sub MeterAutoLoggingCheckBox_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles MeterAutoLoggingCheckBox.CheckedChanged
         MeterAutoLoggingGroupBox.Enabled = MeterAutoLoggingCheckBox.Checked
     End Sub
 
@@ -152,7 +152,7 @@ Partial Public Class OptionsForm
 #End Region
 
 
-#Region "Read and Write Noise Doset from Meter Device and File"
+#Region "Read and Write Noise Dose Setup from Meter Device and File"
 
 
     ''' <summary>
@@ -525,7 +525,7 @@ Partial Public Class OptionsForm
         ' Array.Clone copies only the references, but the import loop puts new objects into the
         ' slots instead of changing the old ones, so this backup still points at the presets that
         ' were there before the import.
-        Dim lastConigurationBackup() As Selverix.Devices.NoiseMeasurement.Configuration = DirectCast(NoiseDoseConfiguration.Clone(), Selverix.Devices.NoiseMeasurement.Configuration())
+        Dim lastConfigurationBackup() As Selverix.Devices.NoiseMeasurement.Configuration = DirectCast(NoiseDoseConfiguration.Clone(), Selverix.Devices.NoiseMeasurement.Configuration())
         Try
             ' Presets are read only when the header matches. Otherwise the working array is left
             ' unchanged.
@@ -548,7 +548,7 @@ Partial Public Class OptionsForm
         Catch ex As Exception
             ' Any failure partway through reading puts back all seven earlier presets, so the
             ' working array never mixes presets from the file with the ones it had before.
-            NoiseDoseConfiguration = DirectCast(lastConigurationBackup.Clone(), Selverix.Devices.NoiseMeasurement.Configuration())
+            NoiseDoseConfiguration = DirectCast(lastConfigurationBackup.Clone(), Selverix.Devices.NoiseMeasurement.Configuration())
             MsgBox(Selverix.Text.GetFileDataErrorMessage(FileName, Nothing), MsgBoxStyle.Critical, Selverix.Devices.Text.ImportNoiseConfig)
             Exit Sub
         Finally

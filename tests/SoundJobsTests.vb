@@ -126,9 +126,9 @@ Public Class SoundJobsTests
 
             Part(calculator, "FirstTimeDateTimePicker").Value = Start.AddSeconds(5)
             Part(calculator, "LastTimeDateTimePicker").Value = Start.AddSeconds(8)
-            Assert.Empty(CType(Invoke(calculator, "GetSelectedSoundDatatsets"), SoundLevelDataset()))
+            Assert.Empty(CType(Invoke(calculator, "GetSelectedSoundDatasets"), SoundLevelDataset()))
             Part(calculator, "LastTimeDateTimePicker").Value = Start.AddSeconds(20)
-            Assert.Single(CType(Invoke(calculator, "GetSelectedSoundDatatsets"), SoundLevelDataset()))
+            Assert.Single(CType(Invoke(calculator, "GetSelectedSoundDatasets"), SoundLevelDataset()))
         End Using
     End Sub
 

@@ -172,7 +172,7 @@ Namespace NoiseMeasurement
 
             heading(Text.ReportDevice)
             line(Text.MeterSerial, serial.MeterSerial)
-            line(Text.MicrophoneSerial, serial.MicrophoneSerail)
+            line(Text.MicrophoneSerial, serial.MicrophoneSerial)
             line(Text.DoseSerial, serial.DoseSerial)
 
             heading(Text.ReportRun)
