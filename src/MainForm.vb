@@ -803,7 +803,7 @@ Public Class MainForm
       programName &= "(M)"
     End If
 
-    Me.Text = String.Format("{0}", programName)
+    Me.Text = programName
 
     ' A negative X means no position has been saved. A window that was left at a negative X, such
     ' as on a monitor to the left, is centred instead.
@@ -1047,8 +1047,6 @@ Public Class MainForm
 
     newLocation = New Point(Me.Location.X + GraphicFormLocationOffset.X, Me.Location.Y + GraphicFormLocationOffset.Y)
 
-    Dim ptOnMeter As Point = MeterPictureBox.PointToScreen(MeterPictureBox.Location)
-
     Me.SuspendLayout()
     MenuStrip1.Visible = False
     ToolStrip1.Visible = False
@@ -1070,7 +1068,6 @@ Public Class MainForm
     If Me.FormBorderStyle <> Windows.Forms.FormBorderStyle.None Then Exit Sub
 
     Dim newLocation As Point = New Point(Me.Location.X - GraphicFormLocationOffset.X, Me.Location.Y - GraphicFormLocationOffset.Y)
-    Dim ptOnMeter As Point = MeterPictureBox.PointToScreen(MeterPictureBox.Location)
 
     Me.SuspendLayout()
     MenuStrip1.Visible = True

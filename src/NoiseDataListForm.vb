@@ -334,8 +334,7 @@ Public Class NoiseDataListForm
     End Function
 
     Private Sub SaveToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveToolStripButton.Click
-        Dim folder As String = My.Settings.NoiseDataSaveFolder
-        Dim fileName As String = NoiseDoseDataset.GetFileNameForSaveNoiseDatasets(folder)
+        Dim fileName As String = NoiseDoseDataset.GetFileNameForSaveNoiseDatasets(My.Settings.NoiseDataSaveFolder)
         ' Without a file name, nothing is written and the cursor is left alone.
         If String.IsNullOrEmpty(fileName) Then
             Exit Sub

@@ -184,8 +184,7 @@ Partial Public Class OptionsForm
                                       New SoundLevel(100.3),
                                       New SoundLevel(72.8), u, d
                                       )
-        Dim testrpt As RichTextBox = CType(NoiseDoseDataset.ToReport(s), RichTextBox)
-        testrpt.SaveFile("j:\t2.rtf")
+        NoiseDoseDataset.ToReport(s).SaveFile("j:\t2.rtf")
     End Sub
 
 #Region " Tree "

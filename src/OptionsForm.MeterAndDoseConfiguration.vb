@@ -187,7 +187,7 @@ Partial Public Class OptionsForm
             .FrequencyWeightSPL <= FrequencyWeight.C AndAlso
             .TimeWeight >= Selverix.Devices.SoundMeasurement.TimeWeight.Fast AndAlso
             .TimeWeight <= Selverix.Devices.SoundMeasurement.TimeWeight.Impulse AndAlso
-            DoseExchangeRateItem.FirstOrDefault(Function(c) CType(c.Value, Integer) = .ExchangeRate) IsNot Nothing AndAlso
+            DoseExchangeRateItem.FirstOrDefault(Function(c) c.Value = .ExchangeRate) IsNot Nothing AndAlso
             DoseFrequencyWeightPeakItem.FirstOrDefault(Function(f) f.Value = .FrequencyWeightPEAK) IsNot Nothing AndAlso
             DoseSpecificDurationItem.FirstOrDefault(Function(d) d.Value = .RunningTime) IsNot Nothing Then
                 Return True
@@ -203,7 +203,7 @@ Partial Public Class OptionsForm
     Private Function IsNoiseDoseConfigOK(ByVal config() As Selverix.Devices.NoiseMeasurement.Configuration) As Boolean
         If config IsNot Nothing AndAlso config.Length = 7 Then
             For k As Integer = 0 To 6
-                If CType(config(k).Rule, Rule) <> k OrElse Not IsNoiseDoseConfigOK(config(k)) Then Return False
+                If config(k).Rule <> k OrElse Not IsNoiseDoseConfigOK(config(k)) Then Return False
             Next
         Else
             Return False

@@ -219,11 +219,6 @@ Partial Public Class OptionsForm
 
     Private ReadOnly Property IsPcSoundLevelChanged() As Boolean
         Get
-            Dim autoRecordTime As New TimeSpan(Me.PcAutoRecordSoundIntervalDateTimePicker.Value.Hour, _
-                                               Me.PcAutoRecordSoundIntervalDateTimePicker.Value.Minute, _
-                                               Me.PcAutoRecordSoundIntervalDateTimePicker.Value.Second)
-
-
             If Me.IsPcAutoLoggingChanged OrElse _
                 Me.IsRealTimeSoundGraphChanged OrElse _
                 Me.IsSoundLogGraphChanged Then Return True

@@ -47,12 +47,9 @@ Public Class ProgressBarForm
     End Sub
 
     Public Sub ShowProgressBar(ByVal Now As Long, ByVal Max As Long)
-        Dim i As Integer
         ' The multiplication comes before the integer division, so small ratios are not lost. For
         ' example, 3 of 8 gives 300 \ 8 = 37. A Max of zero throws DivideByZeroException.
-        i = CInt(Now * 100L \ Max)
-
-        ShowProgressBar(i)
+        ShowProgressBar(CInt(Now * 100L \ Max))
     End Sub
 
     Private Sub ShowElapsedTime(ByVal objTime As TimeSpan)
@@ -67,7 +64,7 @@ Public Class ProgressBarForm
         Me.Text = strTitle
         Me.MessageLabel.Text = strMessage
         ' Resets the bar to 0% before the clock starts.
-        ShowProgressBar(CInt(0))
+        ShowProgressBar(0)
 
         StartProgress()
     End Sub

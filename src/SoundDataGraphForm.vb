@@ -154,7 +154,7 @@ Public Class SoundDataGraphForm
     Private Sub Protocol_ResponseNowSoundData(ByVal sender As Object, ByVal e As ResponseEventArgs)
         ' The response dataset is cloned, and the clone then gets the local receive time in place
         ' of its own.
-        Dim sld As SoundLevelDataset = DirectCast(DirectCast(DirectCast(e.Response, Selverix.Devices.Communication.Responses.NowSoundDatasetResponse).NowSoundDataset, ICloneable).Clone(), SoundLevelDataset)
+        Dim sld As SoundLevelDataset = DirectCast(DirectCast(e.Response, Selverix.Devices.Communication.Responses.NowSoundDatasetResponse).NowSoundDataset.Clone(), SoundLevelDataset)
 
         ' Readings that arrive while the timer is stopped are dropped, including before the chart
         ' begins.
@@ -219,12 +219,11 @@ Public Class SoundDataGraphForm
             maxDateTime = Microsoft.VisualBasic.Now
             minDateTime = DateAdd(DateInterval.Second, -My.Settings.RealtimeSoundGraphTimeWidth, maxDateTime)
 
-            Dim temp As DateTime = minDateTime
             ' FindIndex gives the first point inside the window, and the minus one keeps one
             ' earlier point so the line reaches the left edge. Example: first point inside at
             ' index 5 gives ind 4, removing indices 0 to 3. If no point is inside, FindIndex
             ' returns -1, ind is -2, and nothing is removed.
-            Dim ind As Integer = RealtimeSoundDatasets.FindIndex(Function(x As SoundLevelDataset) x.DateTime >= temp) - 1
+            Dim ind As Integer = RealtimeSoundDatasets.FindIndex(Function(x As SoundLevelDataset) x.DateTime >= minDateTime) - 1
             If ind >= 0 Then
                 RealtimeSoundDatasets.RemoveRange(0, ind)
             End If

@@ -221,7 +221,7 @@ Public Class SoundDataListForm
             My.Settings.SoundListColumnWidth.Count <> ListColumn.TotalMember Then
             My.Settings.SoundListColumnWidth = New System.Collections.Specialized.StringCollection()
             For i As Integer = 0 To ListColumn.FinalMember
-                My.Settings.SoundListColumnWidth.Add(-(2).ToString())
+                My.Settings.SoundListColumnWidth.Add((-2).ToString())
             Next i
         End If
         If My.Settings.SoundListItemDisplayOrder Is Nothing OrElse _
@@ -388,7 +388,7 @@ Public Class SoundDataListForm
                     LeqSelButton.Enabled = False
                 Case 1, 2
                     ' The single entry has value 0, so the filter uses time weight 0.
-                    TimeWeightComboBox.DataSource = New ComboBoxItem() {New ComboBoxItem(SoundLevelDataset.GetTimeWeightText(Selverix.Devices.SoundMeasurement.TimeWeight.F), 0)}.ToArray()
+                    TimeWeightComboBox.DataSource = New ComboBoxItem() {New ComboBoxItem(SoundLevelDataset.GetTimeWeightText(Selverix.Devices.SoundMeasurement.TimeWeight.F), 0)}
                     FrequencyWeightComboBox.DataSource = FrequencyWeightComboBoxItems
                     LeqSelButton.Enabled = False
             End Select

@@ -264,7 +264,7 @@ Namespace NoiseMeasurement
 			' later reply cannot restart the download.
 			If [Step] = GetMeterConfigStep Then
 				RemoveHandlerFromMeterConfigResponse()
-				CType(Datasets, NoiseDoseList).MeterConfig = CType(e.[Response], Responses.MeterConfigResponse).MeterConfig
+				CType(Datasets, NoiseDoseList).MeterConfig = CType(e.Response, Responses.MeterConfigResponse).MeterConfig
 				MyBase.DownloadFirst()
 			End If
 		End Sub
@@ -273,7 +273,7 @@ Namespace NoiseMeasurement
 			' Only step 0 expects device information. A reply of another type leaves the handler
 			' attached to wait for the right one.
 			If [Step] = 0 Then
-				Dim response As Responses.DeviceInformationResponse = TryCast(e.[Response], Responses.DeviceInformationResponse)
+				Dim response As Responses.DeviceInformationResponse = TryCast(e.Response, Responses.DeviceInformationResponse)
 				If response IsNot Nothing Then
 					RemoveHandlerFromDeviceInformationResponse()
 					ItemCount = response.DeviceInformation.NdmCount
