@@ -214,12 +214,12 @@ Partial Public Class NoiseDataGraphForm
                 If (counter >= needed) Then Exit Do
                 m -= 1
                 counter += SoundLevelCounter(m)
-            Loop While (m <> 0)
+            Loop While (m <> UnderloadIndex)
             ' 300 marks overload and -100 marks underload. Otherwise bin 554 gives (554 - 1 + 100)
             ' / 10 = 65.3 dB.
             If (m = OverloadIndex) Then
                 levels(i) = 300
-            ElseIf (m = 0) Then
+            ElseIf (m = UnderloadIndex) Then
                 levels(i) = -100
             Else
                 levels(i) = (m - 1 + MinValueX10) / 10

@@ -140,7 +140,7 @@ Public Class NoiseDataListForm
         NoiseDataListView.VirtualListSize = 0
         ' The initial headers mark column 0 as ascending, which matches the defaults of
         ' ListItemSortColumn and ListItemSortOrder.
-        NoiseListHelper.MakeListColumns(0, SortOrder.Ascending)
+        NoiseListHelper.MakeListColumns(ListColumn.Item, SortOrder.Ascending)
 
         ' A negative saved X or width leaves the designer's location or size in place.
         If My.Settings.NoiseDataFormLocation.X >= 0 Then Me.Location = My.Settings.NoiseDataFormLocation
@@ -197,10 +197,10 @@ Public Class NoiseDataListForm
             With .Item(index)
                 ' subItems is in ListColumn order, and Key + 1 gives a 1-based item number.
                 Dim subItems As String() = {(.Key + 1).ToString, String.Format("{0:d} {0:HH:mm:ss}", .Value.PlayInfo.BeginTime), String.Format("{0:d} {0:HH:mm:ss}", .Value.PlayInfo.EndTime), NoiseDoseDataset.GetStartReasonText(.Value.PlayInfo.StartReason), NoiseDoseDataset.GetEndReasonText(.Value.PlayInfo.StopReason)}
-                e.Item = New ListViewItem(subItems(0))
+                e.Item = New ListViewItem(subItems(ListColumn.Item))
                 For i As Integer = 1 To NoiseDataListView.Columns.Count - 1
                     ' Each column's Tag holds its ListColumn value, so the cells follow the user's
-                    ' column order. Column 0 always shows subItems(0).
+                    ' column order. Column 0 always shows the Item cell.
                     e.Item.SubItems.Add(subItems(CInt(NoiseDataListView.Columns.Item(i).Tag)))
                 Next i
             End With

@@ -171,7 +171,7 @@ Partial Public Class OptionsForm
                                       New PlayInformation(
                                           New Date(2014, 1, 12, 5, 34, 27),
                                           New Date(2014, 1, 14, 17, 29, 59),
-                                          2371, DeviceClass.ST130, CType(1, StartReason), CType(2, StopReason)),
+                                          2371, DeviceClass.ST130, StartReason.Schedule, CType(2, StopReason)),
                                       {1000, 1100, 1200, 1300, 1400, 1500, 1600, 1700, 1800},
                                       New SoundLevelDataset(103.7, MeasureRange.Range40_130, RecordKind.Real, TimeWeight.F, FrequencyWeight.A, New DateTime(2014, 1, 2, 2, 35, 8)),
                                       New SoundLevelDataset(79.1, MeasureRange.Range40_130, RecordKind.Real, TimeWeight.F, FrequencyWeight.A, New DateTime(2013, 12, 29, 18, 33, 47)),

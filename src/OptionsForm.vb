@@ -38,8 +38,8 @@ Partial Public Class OptionsForm
 
     ' Dose Setup
     ' ==========================================================================================
-    Private Shared ReadOnly DoseFrequencyWeightPeakItem As ComboBoxItem() = New ComboBoxItem() {New ComboBoxItem("C", 1), _
-                                                                         New ComboBoxItem("Z", 2)}
+    Private Shared ReadOnly DoseFrequencyWeightPeakItem As ComboBoxItem() = New ComboBoxItem() {New ComboBoxItem("C", SoundMeasurement.FrequencyWeight.C), _
+                                                                         New ComboBoxItem("Z", SoundMeasurement.FrequencyWeight.Z)}
     ''' <summary>
     ''' Each value is the duration in minutes, so the text and the number must agree. For example,
     ''' "8 hours" is 8 × 60 = 480 and "24 hours" is 24 × 60 = 1440. Shared ReadOnly only fixes the

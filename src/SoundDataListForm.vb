@@ -11,8 +11,8 @@ Public Class SoundDataListForm
     Private Class SoundDataListItemSorter
         Inherits ListViewItemSorter(Of KeyValuePair(Of Integer, SoundLevelDataset))
         Public Sub New()
-            ' Default sort column is 0, the Item column.
-            MyBase.SortColumn = 0
+            ' The default sort column is the Item column.
+            MyBase.SortColumn = ListColumn.Item
         End Sub
         Public Sub New(ByVal column As ListColumn)
             MyBase.SortColumn = column
@@ -144,9 +144,9 @@ Public Class SoundDataListForm
     Private Property TimeWeight As TimeWeight
         Get
             If TimeWeightComboBox.Items.Count = 0 Then
-                ' With no items (cleared when Mode index 3 is selected), SelectedValue is Nothing,
-                ' so time weight 3 is returned for filtering.
-                Return CType(3, Selverix.Devices.SoundMeasurement.TimeWeight)
+                ' With no items (cleared when the Peak mode is selected), SelectedValue is Nothing,
+                ' so the Peak time weight is returned for filtering.
+                Return Selverix.Devices.SoundMeasurement.TimeWeight.Peak
             Else
                 Return CType(TimeWeightComboBox.SelectedValue, TimeWeight)
             End If
@@ -242,7 +242,7 @@ Public Class SoundDataListForm
             Me.SoundDataListView, Me.ListColumnName, My.Settings.SoundListColumnWidth, _
             My.Settings.SoundListItemDisplayOrder, My.Settings.SoundListItemVisible)
         ' With size 0, no rows are requested while the columns are rebuilt.
-        SoundDataListView.VirtualListSize = 0 : SoundListHelper.MakeListColumns(0, SortOrder.Ascending)
+        SoundDataListView.VirtualListSize = 0 : SoundListHelper.MakeListColumns(ListColumn.Item, SortOrder.Ascending)
         ' Each item's Value is its index, so selecting the Nth text yields enum value N.
         RecordKindComboBoxItems = SoundLevelDataset.GetRecordKindText( _
             ).Select(Function(x, index) New ComboBoxItem(x, index) _

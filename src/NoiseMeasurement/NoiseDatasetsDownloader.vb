@@ -270,9 +270,9 @@ Namespace NoiseMeasurement
 		End Sub
 
 		Protected Overrides Sub Protocol_ResponseDeviceInformation(sender As Object, e As Selverix.Communication.Responses.ResponseEventArgs)
-			' Only step 0 expects device information. A reply of another type leaves the handler
-			' attached to wait for the right one.
-			If [Step] = 0 Then
+			' Only the DeviceInformation step expects device information. A reply of another type
+			' leaves the handler attached to wait for the right one.
+			If [Step] = DownloadStep.DeviceInformation Then
 				Dim response As Responses.DeviceInformationResponse = TryCast(e.Response, Responses.DeviceInformationResponse)
 				If response IsNot Nothing Then
 					RemoveHandlerFromDeviceInformationResponse()
