@@ -34,10 +34,6 @@ Partial Public Class OptionsForm
 
 #End Region
 
-#Region " Initialize "
-
-#End Region
-
 #Region " Protocol "
 
     ''' <summary>

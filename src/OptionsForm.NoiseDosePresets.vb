@@ -4,8 +4,6 @@ Imports Selverix.Devices.NoiseMeasurement
 Partial Public Class OptionsForm
     Inherits System.Windows.Forms.Form
 
-    'Required by the Windows Form Designer
-
     Private _Status As MyStatus = MyStatus.Initialize
 
     'Noise dose configuration

@@ -65,17 +65,8 @@ Partial Public Class OptionsForm
                                                                          New ComboBoxItem("5 dB", 5), _
                                                                          New ComboBoxItem("6 dB", 6)}
 
-    'Dose Configuration 
-    ' ==========================================================================================
-
-    ' old state
-    ' ==========================================================================================
-
     ' old configuration
     ' ==========================================================================================
     Private OldMeterConfiguration As Meter.Configuration 'store the old configuration if there is changed on meter setting
-
-    ' new configuration
-    ' ==========================================================================================
 #End Region
 End Class

@@ -3,8 +3,8 @@ Imports Selverix.Devices
 Imports Selverix.Devices.SoundMeasurement
 
 ''' <summary>
-''' The sound data jobs as the program joins them: the list's filters and sorting, the recorded
-''' sound graph and its printed page, and the Leq/SEL calculator over a date-time range.
+''' The sound data windows: the list's filters and sorting, the recorded sound graph and its
+''' printed page, and the Leq/SEL calculator over a date-time range.
 ''' </summary>
 Public Class SoundJobsTests
 
