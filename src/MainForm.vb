@@ -1000,13 +1000,13 @@ Public Class MainForm
   Private Sub AddHandlerToRealtimeNoiseGraphForm()
     RemoveHandlerFromRealtimeNoiseGraphForm()
     If RealtimeNoiseGraphForm IsNot Nothing Then
-      AddHandler RealtimeNoiseGraphForm.FormClosed, AddressOf MeasuringNoiseGraphForm_Closed
+      AddHandler RealtimeNoiseGraphForm.FormClosed, AddressOf RealtimeNoiseGraphForm_Closed
     End If
   End Sub
 
   Private Sub RemoveHandlerFromRealtimeNoiseGraphForm()
     If RealtimeNoiseGraphForm IsNot Nothing Then
-      RemoveHandler RealtimeNoiseGraphForm.FormClosed, AddressOf MeasuringNoiseGraphForm_Closed
+      RemoveHandler RealtimeNoiseGraphForm.FormClosed, AddressOf RealtimeNoiseGraphForm_Closed
     End If
   End Sub
 
@@ -1014,7 +1014,7 @@ Public Class MainForm
   ''' The noise chart follows the same pattern as the sound chart: detach, clear the field, then
   ''' uncheck. The unchecking pass sees Nothing and does not close the form again.
   ''' </summary>
-  Private Sub MeasuringNoiseGraphForm_Closed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs)
+  Private Sub RealtimeNoiseGraphForm_Closed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs)
     RemoveHandlerFromRealtimeNoiseGraphForm()
     If RealtimeNoiseGraphForm IsNot Nothing Then
       RealtimeNoiseGraphForm = Nothing

@@ -45,10 +45,10 @@ Partial Public Class OptionsForm
 
     Private Property Status() As MyStatus
         Get
-            Return Me.privateStatus
+            Return Me._Status
         End Get
         Set(ByVal value As MyStatus)
-            Me.privateStatus = value
+            Me._Status = value
             Select Case value
                 Case Is = MyStatus.Normal
                     ' Enabling everything also switches ApplyButton on, so the next line must
@@ -103,8 +103,6 @@ Partial Public Class OptionsForm
             Me.ApplyButton.Enabled = value
         End Set
     End Property
-
-    Private privateStatus As MyStatus
 
     Private ReadOnly Property IsPcOptionsChanged() As Boolean
         Get
@@ -523,27 +521,24 @@ Partial Public Class OptionsForm
 
 #Region " Date Time "
 
-    Private privateIsMeterDateChanged As Boolean
-    Private privateIsMeterTimeChanged As Boolean
-
     Private Property IsMeterDateChanged() As Boolean
         Get
-            Return Me.privateIsMeterDateChanged
+            Return Me._IsMeterDateChanged
         End Get
         Set(ByVal value As Boolean)
             ' The setter refreshes ApplyButton, so clearing the flags after a write also updates
             ' the button.
-            Me.privateIsMeterDateChanged = value
+            Me._IsMeterDateChanged = value
             Me.ApplyButton.Enabled = Me.IsChanged
         End Set
     End Property
 
     Private Property IsMeterTimeChanged() As Boolean
         Get
-            Return Me.privateIsMeterTimeChanged
+            Return Me._IsMeterTimeChanged
         End Get
         Set(ByVal value As Boolean)
-            Me.privateIsMeterTimeChanged = value
+            Me._IsMeterTimeChanged = value
             Me.ApplyButton.Enabled = Me.IsChanged
         End Set
     End Property
